@@ -1,0 +1,13 @@
+Option Strict On
+Option Explicit On 
+
+Imports Geometry
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuToolsObjectSnapSnapPointExtension As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsObjectSnapRadiusAroundSnapPoint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnutbToolsObjectSnapRadiusAroundSnapPoint As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents mnuFilePageSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFilePrintPreview As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuViewCommandInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tt As System.Windows.Forms.ToolTip
+    Friend WithEvents mnuToolsObjectSnapSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsObjectSnapHelpers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsObjectSnapHelpersMidpointLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsObjectSnapHelpersAngledLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsddbSnapHelpers As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tsbSnapSep7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbJoin As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuToolsObjectSnapHelpersHVLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpCommandInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsMeasure As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbRuler As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbProtractor As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuToolsMeasure As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsMeasureLength As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsMeasureAngle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbSnapNode As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuToolsObjectSnapHelpersCircle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecentFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileImportMyCAD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsObjectSnapHelpersPerpendicularLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsObjectSnapHelpersTangentLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDrawSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDrawLineBT As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDrawLineBT_PT As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDrawCircleBT As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDrawCircleBT_TTR As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsObjectsSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsddbByTangent As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tsbRadialArray As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuModifyRadialArray As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditUngroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrouping As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbGroup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbUngroup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuEditUngroupAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbUngroupAll As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuViewCommandHistory As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSep3 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,15 @@
+#Region "Compile Options"
+
+Option Strict On
+Option Explicit On
+
+#End Region
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+
+End Class
