@@ -18,7 +18,12 @@ namespace GroupHandler
 		/// XML serialization skips the parent link, since parent and child reference each other.
 		/// </summary>
 		[XmlIgnore]
-		public Group Group {
+		public Group ParentGroup {
+			get { return mParent; }
+			set { mParent = value; }
+		}
+
+		Group IGroupable.Group {
 			get { return mParent; }
 			set { mParent = value; }
 		}

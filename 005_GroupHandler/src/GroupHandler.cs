@@ -49,7 +49,7 @@ namespace GroupHandler
 				else if (!groups.Contains(o.Group))
 				{
 					Group o_parent = GetHighestParentGroup(o.Group);
-					o_parent.Group = g;
+					o_parent.ParentGroup = g;
 					g.Add(o_parent);
 					groups.Add(o.Group);
 				}
@@ -66,10 +66,10 @@ namespace GroupHandler
 		{
 			//note the object in the group array list are only 1st level.
 			//have to move them all into the top group
-			if (Group.Group != null)
-				Group.Group.Remove(Group);
+			if (Group.ParentGroup != null)
+				Group.ParentGroup.Remove(Group);
 			foreach (IGroupable o in Group)
-				o.Group = o.Group.Group;
+				o.Group = o.Group.ParentGroup;
 		}
 
 		public static bool UngroupAll(object[] Objects)
@@ -103,8 +103,8 @@ namespace GroupHandler
 			if (Group == null)
 				return null;
 			Group findTopParent = Group;
-			while (findTopParent.Group != null)
-				findTopParent = findTopParent.Group;
+			while (findTopParent.ParentGroup != null)
+				findTopParent = findTopParent.ParentGroup;
 			return findTopParent;
 		}
 
@@ -207,13 +207,13 @@ namespace GroupHandler
 				Group sourceGroup = (Group)CurrentGroups[ig];
 				Group cloneGroup = (Group)NewGroups[ig];
 
-				if (sourceGroup.Group != null)
+				if (sourceGroup.ParentGroup != null)
 				{
 					//make the group we're handling part of the other group
 
 					if (!MakeSerializableMode)
 					{
-						cloneGroup.Group = (Group)NewGroups[CurrentGroups.IndexOf(sourceGroup.Group)];
+						cloneGroup.ParentGroup = (Group)NewGroups[CurrentGroups.IndexOf(sourceGroup.ParentGroup)];
 					}
 					else
 					{
@@ -281,8 +281,8 @@ namespace GroupHandler
 						ProcessedGroups.Add(o.Group);
 					}
 
-					if (o.Group.Group != null && !ProcessedGroups.Contains(o.Group.Group))
-						GetAllGroups(o.Group.Group, ref ProcessedGroups);
+					if (o.Group.ParentGroup != null && !ProcessedGroups.Contains(o.Group.ParentGroup))
+						GetAllGroups(o.Group.ParentGroup, ref ProcessedGroups);
 				}
 			}
 
@@ -322,7 +322,7 @@ namespace GroupHandler
 				XMLSerializableGroupData cloneGroupData = new XMLSerializableGroupData();
 				cloneGroupData = (XMLSerializableGroupData)NewGroupData.Objects[ig];
 
-				if (sourceGroup.Group != null)
+				if (sourceGroup.ParentGroup != null)
 				{
 					//make the group we're handling part of the other group
 
@@ -452,13 +452,13 @@ namespace GroupHandler
 
 			int ret = 0;
 
-			if (Group.Group != null && !ProcessedGroups.Contains(Group))
+			if (Group.ParentGroup != null && !ProcessedGroups.Contains(Group))
 			{
 				ProcessedGroups.Add(Group);
 
-				if (!Group.Group.Contains(Group))
+				if (!Group.ParentGroup.Contains(Group))
 					ret = 1;
-				return ret + GroupParentErrCount(Group.Group, ref ProcessedGroups);
+				return ret + GroupParentErrCount(Group.ParentGroup, ref ProcessedGroups);
 			}
 
 			return 0;
@@ -473,7 +473,7 @@ namespace GroupHandler
 			{
 				if (o is Group)
 				{
-					if (((Group)o).Group != Group)
+					if (((Group)o).ParentGroup != Group)
 						PrntGrpErrRet++;
 
 					CheckParentObjectErrCount((Group)o, Objects, ref GrpObjErrRet, ref PrntGrpErrRet, ref RedundantGrpRet);
