@@ -4,6 +4,22 @@ Imports System.Drawing
 
 Public Module Functions
 
+#Region "Parsing Functions"
+
+	''' <summary>
+	''' Parses text of the form "x,y" (a space may follow the comma) into Point.
+	''' </summary>
+	''' <returns>False, leaving Point as it was, if the text is no such point.</returns>
+	Public Function Is2DPoint(ByVal Text As String, ByRef Point As PointD) As Boolean
+		Dim Coordinates() As String = Split(Text, ",")
+		If UBound(Coordinates) <> 1 Then Return False
+		If Not (IsNumeric(Coordinates(0)) And IsNumeric(Coordinates(1))) Then Return False
+		Point = New PointD(CDec(Coordinates(0)), CDec(Coordinates(1)))
+		Return True
+	End Function
+
+#End Region
+
 #Region "Comparison Functions"
 
 	''' <summary>

@@ -4,7 +4,8 @@
 Public Interface IGrippable
     ' Allows an object to be editable with grips.
 
-    ' Grip property is wildcarded to implementing class.
+    Default ReadOnly Property Grip(ByVal Index As Integer) As GripEditing.Grip
+    ' returns the grip at Index.
 
     ReadOnly Property GripCount() As Integer
     ' returns grip count.

@@ -15,6 +15,16 @@ Public Class ZoomPanHandler
     Public Delegate Sub ZoomPercentChangedEventHandler(ByVal NewPercent As Single)
     Public Event ZoomPercentChanged As ZoomPercentChangedEventHandler
 
+    ''' <summary>
+    ''' Starts at zoom 1 and no pan; a calibration of 1 makes zoom 1 show as 100%.
+    ''' </summary>
+    Public Sub New(ByVal nGraphicsHandler As GraphicsHandler, ByVal nInvertY As Boolean)
+        mGraphicsHandler = nGraphicsHandler
+        mblnInvertY = nInvertY
+        mdblZoom = 1
+        mdblZoomPercentCalibration = 1
+    End Sub
+
     Public Property Pan() As PointF
         Get
             Return mpntPan

@@ -544,7 +544,7 @@ Public Class ComNew : Inherits ComBase : Implements IComIcon
         ' The empty drawing has nothing to save and no file name.
         MainClass.IsSaved = True
         MainClass.FileName = ""
-        MainClass.ZP.ZoomPercent = 100
+        MainClass.ZP.ZoomPercent(100)
         MainClass.ZP.Pan = New Point(-10, -10)
         MainClass.RedrawGraphics()
         MainClass.RaiseEvent_ClearPromptHistory()

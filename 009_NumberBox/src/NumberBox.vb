@@ -40,6 +40,8 @@ Public Class NumberBox
 				dblTxtValue = mMaxVal
 			End If
 
+			dblTxtValue = ApplySignLimits(dblTxtValue)
+
 			Return dblTxtValue
 		End Get
 		Set(ByVal Value As Decimal)
@@ -52,9 +54,18 @@ Public Class NumberBox
 				Value = mMaxVal
 			End If
 
+			Value = ApplySignLimits(Value)
+
 			MyBase.Text = Value
 		End Set
 	End Property
+
+	Private Function ApplySignLimits(ByVal Value As Decimal) As Decimal
+		If mValLimitType And ValueLimitType.NonNegative AndAlso Value < 0 Then Value = 0
+		If mValLimitType And ValueLimitType.Positive AndAlso Value < 0 Then Value = -Value
+		If mValLimitType And ValueLimitType.NonZero AndAlso Value = 0 Then Value = 1
+		Return Value
+	End Function
 
 	Public Property MinimumValue() As Decimal
 		Get

@@ -101,6 +101,13 @@ Namespace Objects.Handlers.Snap
         SnapPointExtension = 3 ' "OESP"
         RadiusAroundSnapPoint = 4 ' "RASP"
         Tangent = 5         ' "TO"
+        InfiniteLine = 6
+        Perpendicular = 7
+        Perpendicular_Point = 8
+        Intersect = 9
+        SelectedObject = 10
+        Points = 16         ' snap to the guide's points; flag, combined with Lines
+        Lines = 32          ' snap to the guide itself; flag, combined with Points
         Custom = 99         ' "CO"
 
     End Enum

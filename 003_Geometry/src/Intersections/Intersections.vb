@@ -98,20 +98,20 @@ Namespace Intersections
                 Intersections.InfiniteIntersections = True
                 Return Intersections
             End If
-            If Not Line1.Trueness(Leniancy) AndAlso Not Line2.Trueness(Leniancy) Then
+            If Not Line1.IsVertical(Leniancy) AndAlso Not Line2.IsVertical(Leniancy) Then
                 'Neither line is a "true" vertical line - the general calculation below applies.
-            ElseIf Line1.Trueness(Leniancy) AndAlso Line2.Trueness(Leniancy) Then
+            ElseIf Line1.IsVertical(Leniancy) AndAlso Line2.IsVertical(Leniancy) Then
                 'Both lines are "true" vertical lines.
                 If AE(Line1.Point1.X, Line2.Point1.X, Leniancy) = False Then 'Vertical parallels will NEVER intersect.
                     Return Intersections
                 End If
                 GoTo SameLines
-            ElseIf Line1.Trueness(Leniancy) AndAlso Not Line2.Trueness(Leniancy) Then
+            ElseIf Line1.IsVertical(Leniancy) AndAlso Not Line2.IsVertical(Leniancy) Then
                 'Line1 is a true vertical line but Line2 is not. We can still find the intersection point.
                 X = Line1.Point1.X
                 Y = Line2.FormulaY(X)
                 GoTo SkipCalcs
-            ElseIf Line2.Trueness(Leniancy) AndAlso Not Line1.Trueness(Leniancy) Then
+            ElseIf Line2.IsVertical(Leniancy) AndAlso Not Line1.IsVertical(Leniancy) Then
                 'Line2 is a true vertical line but Line1 is not. Basically the same as the last case, just with the lines reversed.
                 X = Line2.Point2.X
                 Y = Line1.FormulaY(X)

@@ -325,7 +325,7 @@ Namespace Objects
         End Function
 
         'Now for the grip editing stuff
-        Public ReadOnly Property Grip(ByVal Index As Integer) As Geometry.GripEditing.Grip
+        Public ReadOnly Property Grip(ByVal Index As Integer) As Geometry.GripEditing.Grip Implements IGrippable.Grip
             Get
                 If Index = 0 Then
                     Return New Geometry.GripEditing.Grip(Me, Index, Center, Geometry.GripEditing.GripTypes.Move)

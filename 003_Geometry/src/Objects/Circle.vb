@@ -195,7 +195,7 @@ Public Class Circle 'Childclass of CircleArcBase
     'IGrippable
     '===========================================================================================
     'Returns the Grip specified by Index except for boundary checking
-    Public ReadOnly Property Grip(ByVal Index As Integer) As GripEditing.Grip
+    Public ReadOnly Property Grip(ByVal Index As Integer) As GripEditing.Grip Implements IGrippable.Grip
         Get
             If Index = 0 Then
                 Return New Grip(Me, Index, Me.Center, GripTypes.Move)

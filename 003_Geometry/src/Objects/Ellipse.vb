@@ -411,7 +411,7 @@ Namespace Objects
 
 #Region "IGrippable"
 
-        Public ReadOnly Property Grip(ByVal Index As Integer) As Grip
+        Public ReadOnly Property Grip(ByVal Index As Integer) As Grip Implements IGrippable.Grip
             Get
                 ' Index 0 is the center move grip, and 1 to 4 are deformation grips at the
                 ' quadrant parameters. The valid range must stay consistent with GripCount.

@@ -144,6 +144,14 @@ Namespace Objects
             mPoint1 = Point1
             mPoint2 = PointD.ByStartAngleLength(Point1, Angle, Length)
         End Sub
+        ''' <summary>
+        ''' The unbounded line y = Slope * x + YIntercept.
+        ''' </summary>
+        Public Sub New(ByVal Slope As Decimal, ByVal YIntercept As Decimal)
+            mblnSegment = False
+            mPoint1 = New PointD(0, YIntercept)
+            mPoint2 = New PointD(1, Slope + YIntercept)
+        End Sub
         Public Sub New()
         End Sub
 
@@ -534,7 +542,7 @@ Namespace Objects
         ''' Indices 0 and 1 reshape the line at its ends, and 2 at the midpoint moves it whole.
         ''' These must stay in step with GripCount and SetGripLocation.
         ''' </summary>
-        Public ReadOnly Property Grip(ByVal Index As Integer) As Geometry.GripEditing.Grip
+        Public ReadOnly Property Grip(ByVal Index As Integer) As Geometry.GripEditing.Grip Implements IGrippable.Grip
             Get
                 If Index = 0 Then
                     Return New Geometry.GripEditing.Grip(Me, Index, mPoint1, Geometry.GripEditing.GripTypes.Deformation)

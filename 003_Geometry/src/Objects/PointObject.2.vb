@@ -205,7 +205,7 @@ Namespace Objects
         ''' Grip is not part of IGrippable, so callers reach it through PointObject. Only index 0 is
         ''' valid; any other index throws ArgumentException.
         ''' </summary>
-        Public ReadOnly Property Grip(ByVal Index As Integer) As Grip
+        Public ReadOnly Property Grip(ByVal Index As Integer) As Grip Implements IGrippable.Grip
             ' returns grip with index "index".
 
             Get

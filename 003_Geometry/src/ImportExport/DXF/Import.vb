@@ -49,5 +49,11 @@ Namespace ImportExport.DXF
             Circle.Radius = CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(40).Data)
             Return Circle
         End Function
+        Public Function ImportPoint(ByVal DXFSection As DXFSection) As PointObject
+            ' Codes 10 and 20 hold the location.
+            Return New PointObject(New Geometry.Objects.PointD( _
+                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data), _
+                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data)))
+        End Function
     End Module
 End Namespace

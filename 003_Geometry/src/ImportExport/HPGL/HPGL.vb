@@ -20,7 +20,7 @@ Namespace ImportExport.HPGL
             For Each HObject In Objects
                 ' Every item in Objects must implement IHPGL, or the For Each conversion throws
                 ' InvalidCastException.
-                Output &= HObject.HPGL(40)
+                Output &= HObject.HPGLCommands(40)
             Next HObject
 
             Return Output

@@ -132,7 +132,7 @@ Namespace Objects.Handlers
                 ' Guide objects built earlier are searched for snaps alongside the drawing
                 ' objects.
                 For Each RelativeObject As RelativeObject In mRelativeObjects
-                    ObjectsToSearch.Add(RelativeObject.Object)
+                    ObjectsToSearch.Add(RelativeObject.RelativeObject)
                 Next
 
                 '### Check for UID.SnapPoints on the relative objects
@@ -186,7 +186,7 @@ Namespace Objects.Handlers
                         If RelativeObject.Type = RelativeObjectTypes.Parallel Then
                             ' Every relative object of type Parallel must implement ISnappable, or
                             ' this cast throws and the catch below removes all snaps.
-                            DirectCast(RelativeObject.Object, ISnappable).CheckForSnap(Point, CSng(Proximity), SnapToParallel, AngleSnapPoints, ObjectUnderConstruction, Leniancy)
+                            DirectCast(RelativeObject.RelativeObject, ISnappable).CheckForSnap(Point, CSng(Proximity), SnapToParallel, AngleSnapPoints, ObjectUnderConstruction, Leniancy)
                         End If
                     Next
                     For Each SnapPoint As SnapPoint In AngleSnapPoints
@@ -403,7 +403,7 @@ Namespace Objects.Handlers
             For Each RelObject As RelativeObject In mRelativeObjects
                 ' Objects are compared only when they have the same runtime type, so = is applied
                 ' to objects of the same kind.
-                If RelObject.Object.GetType Is RelativeObject.GetType AndAlso RelObject.Object = RelativeObject Then Return True
+                If RelObject.RelativeObject.GetType Is RelativeObject.GetType AndAlso RelObject.RelativeObject = RelativeObject Then Return True
             Next
 
             Return False
