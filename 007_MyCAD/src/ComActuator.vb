@@ -3,6 +3,15 @@ Public Class ComActuator
     Public Command As String
     Public Priority As Integer = 0
 
+    ''' <summary>
+    ''' The input a command starts with; it serves as the actuator's priority.
+    ''' </summary>
+    Public Enum enmInputType
+        None
+        Point
+        PointOrConstructor
+    End Enum
+
     Public Sub New(ByVal nCommand As String, Optional ByVal nPriority As Integer = 0)
         Command = nCommand
         Priority = nPriority

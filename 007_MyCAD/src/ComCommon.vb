@@ -1,4 +1,8 @@
 Module ComCommon
+    Public Function Is2DPoint(ByVal Text As String, ByRef Point As Geometry.Objects.PointD) As Boolean
+        Return Geometry.Functions.Is2DPoint(Text, Point)
+    End Function
+
     Public Function Is2DConstructor(ByVal Constructor As String, ByVal RefPoint As Geometry.Objects.PointD, ByRef ReturnPoint As Geometry.Objects.PointD) As Boolean
         If Constructor Like "@*[<>,]*" Then
             Constructor = Right(Constructor, Len(Constructor) - 1)

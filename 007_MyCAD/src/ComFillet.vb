@@ -1,11 +1,11 @@
 Option Explicit On
-Imports MyCAD.GraphicsHandler
-Imports MyCAD.Geometry.Common
-Imports MyCAD.Geometry.ConnectedObjects
-Imports MyCAD.Geometry.Objects
-Imports MyCAD.UndoRedo
-Imports MyCAD.GroupHandler
-Imports MyCAD.General
+Imports GraphicsHandler
+Imports Geometry.Common
+Imports Geometry.ConnectedObjects
+Imports Geometry.Objects
+Imports UndoRedo
+Imports GroupHandler
+Imports General
 ''' <summary>
 ''' Fillet command. It asks for a radius, then repeats selection rounds until nothing is
 ''' selected. All rounds become one undo item.

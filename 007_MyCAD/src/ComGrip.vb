@@ -1,14 +1,14 @@
 Option Explicit On
-Imports MyCAD.Geometry
-Imports MyCAD.Geometry.Objects
-Imports MyCAD.GraphicsHandler
-Imports MyCAD.Geometry.Functions
+Imports Geometry
+Imports Geometry.Objects
+Imports GraphicsHandler
+Imports Geometry.Functions
 Imports System.Windows.Forms
-Imports MyCAD.UndoRedo
-Imports MyCAD.MyCollections
-Imports MyCAD.GroupHandler
-Imports MyCAD.General
-Imports MyCAD.Geometry.GripEditing
+Imports UndoRedo
+Imports MyCollections
+Imports GroupHandler
+Imports General
+Imports Geometry.GripEditing
 
 ''' <summary>
 ''' Grip-editing command. The state runs "OS" (select objects), then "GS" (pick a grip), then
@@ -188,7 +188,7 @@ Imports MyCAD.Geometry.GripEditing
 		If mstrComPos = "GS" Then
 			' A click on empty space starts a new selection. The click is still passed on as a
 			' coordinate.
-			Dim p As PointD = DirectCast(MainClass.ZP.APIn(e.Location), PointD)
+			Dim p As PointD = CType(MainClass.ZP.APIn(e.Location), PointD)
 			Dim grips As ArrayList = ObjectsAtPoint(p, mGrips, 10 / MainClass.ZP.Zoom)
 
 			If grips.Count = 0 Then
@@ -202,7 +202,7 @@ Imports MyCAD.Geometry.GripEditing
 	End Sub
 
 	Public Overrides Sub MouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
-		Dim p As PointD = DirectCast(MainClass.ZP.APIn(e.Location), PointD)
+		Dim p As PointD = CType(MainClass.ZP.APIn(e.Location), PointD)
 
 		If mstrComPos = "GP" Then
 			For Each g As MyCADGrip In mSelectedGrips
@@ -325,6 +325,12 @@ End Class
 	Public Sub New(ByVal MainClass As clsMain, ByVal Grip As Geometry.GripEditing.Grip)
 		MyBase.New(Grip.Owner, Grip.Index, Grip.Location, Grip.Type)
 		mMainClass = MainClass
+	End Sub
+
+	Public Sub Draw(ByVal Canvas As Graphics, Optional ByVal ZoomPan As ZoomPanHandler = Nothing) Implements IDrawable.Draw
+		' A grip shows as a small square around its location.
+		Dim p As PointF = ZoomPan.APOut(CType(Location, PointF))
+		Canvas.DrawRectangle(New Pen(My.Settings.ObjectColor), p.X - 3, p.Y - 3, 6, 6)
 	End Sub
 
 	Public Sub RelocateOverlay(ByVal NewPosition As Geometry.Objects.PointD)

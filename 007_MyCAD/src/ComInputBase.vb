@@ -25,6 +25,8 @@
     Public MustOverride Sub MouseMove(ByVal e As System.Windows.Forms.MouseEventArgs) Implements IComInput.MouseMove
     Public MustOverride Sub LostFocus() Implements IComInput.LostFocus
     Public MustOverride Sub RegainedFocus() Implements IComInput.RegainedFocus
+    Public MustOverride ReadOnly Property IsRequestingPoint() As Boolean Implements IComInput.IsRequestingPoint
+    Public MustOverride ReadOnly Property AllowComObjectModifierStack() As Boolean Implements IComInput.AllowComObjectModifierStack
     Private WithEvents mAvailableCommands As ComAvailableArray
     Protected Sub New(ByVal nMainClass As clsMain, ByVal nName As String, ByVal nActuators As ComActuatorArray, ByVal nDescription As String, Optional ByVal nCategory As String = "Miscellaneous")
         MyBase.New(nMainClass, nName, nActuators, nDescription, nCategory)

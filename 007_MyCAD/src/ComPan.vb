@@ -73,6 +73,18 @@
         End Select
     End Sub
 
+    Public Overrides Sub MouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        mpntLast = e.Location
+    End Sub
+
+    Public Overrides Sub MouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' Dragging with the left button moves the drawing along with the mouse.
+        If e.Button <> MouseButtons.Left Then Return
+        MainClass.ZP.PanBy(mpntLast.X - e.X, mpntLast.Y - e.Y)
+        mpntLast = e.Location
+        MainClass.RedrawGraphics()
+    End Sub
+
     Public Overrides Sub LostFocus()
     End Sub
 

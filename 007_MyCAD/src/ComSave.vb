@@ -162,7 +162,7 @@ End Class
 <CLSCompliant(False)> Public Class MyCADFileData
 
     <Xml.Serialization.XmlAttribute()> Public Version As String
-    Public Objects As MyCADFileDataObjects
+    Public Objects As New MyCADFileDataObjects
 
     <System.Xml.Serialization.XmlRoot(ElementName:="Objects")> Public Class MyCADFileDataObjects
 

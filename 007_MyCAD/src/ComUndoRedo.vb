@@ -1,6 +1,6 @@
 Option Strict On
 
-Imports MyCAD.UndoRedo
+Imports UndoRedo
 
 ''' <summary>
 ''' Redoes the next item from the undo/redo history. RedoMultiple applies several items in one step.

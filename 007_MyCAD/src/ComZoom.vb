@@ -121,8 +121,8 @@
                 If ComCommon.Is2DPoint(Command, p) Then
                     '' Create selection window ''
                     mSW = New GraphicsHandler.SelectionWindow()
-                    ' The constructor check in "Window 2" sees Point1 as stored here. It is
-                    ' converted back with APIn only after the second point is accepted.
+                    ' Point1 is kept in screen coordinates while the window is drawn, and
+                    ' converted back with APIn for relative input and once the second point is accepted.
                     p = MainClass.ZP.APOut(CType(p, PointF))   '' Adjust point for panning and such ''
                     mSW.Point1 = CType(p, PointF)
                     mstrComPos = "Window 2"
@@ -137,7 +137,7 @@
             Case "Window 2"
                 '' Finish Zoom Window ''
                 Dim Point2 As PointD
-                If ComCommon.Is2DPointOrConstructor(Command, CType(mSW.Point1, PointD), Point2) Then
+                If ComCommon.Is2DPointOrConstructor(Command, CType(MainClass.ZP.APIn(mSW.Point1), PointD), Point2) Then
                     mSW.Point1 = MainClass.ZP.APIn(mSW.Point1)   '' Adjust point for panning and such ''
                     mSW.Point2 = CType(Point2, PointF)
 
@@ -182,6 +182,23 @@
 
     Private Sub mSW_IDrawable_Draw(ByVal Canvas As System.Drawing.Graphics, Optional ByVal ZoomPan As GraphicsHandler.ZoomPanHandler = Nothing) Handles mSW.IDrawable_Draw
         Canvas.DrawRectangle(Pens.Gray, Me.mSW.ToRectangle(Nothing))
+    End Sub
+
+    Public Overrides Sub MouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        mpntLastMouseMove = e.Location
+    End Sub
+
+    Public Overrides Sub MouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
+        If mstrComPos = "in_ouT 1" AndAlso e.Button = MouseButtons.Left Then
+            ' Dragging up zooms in and dragging down zooms out, 1% a pixel.
+            MainClass.ZP.ZoomCenter(1.01 ^ (mpntLastMouseMove.Y - e.Y))
+            MainClass.RedrawGraphics()
+        ElseIf mstrComPos = "Window 2" Then
+            ' The window's second corner follows the mouse, in screen coordinates as Point1.
+            mSW.Point2 = e.Location
+            MainClass.GraphicsHandler.Present()
+        End If
+        mpntLastMouseMove = e.Location
     End Sub
 
     Public Overrides Sub LostFocus()

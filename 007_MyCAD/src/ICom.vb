@@ -49,6 +49,9 @@ End Interface
     Function CheckInput(ByVal Command As String) As String
 
     Sub NotifyInvalidInput()
+    ReadOnly Property IsRequestingPoint() As Boolean
+    ReadOnly Property AllowComObjectModifierStack() As Boolean
+    ReadOnly Property AvailableCommands() As ComAvailableArray
     Event AddCommandToPromptHistory(ByVal Command As String)
 
     Event Prompt(ByVal Text As String)
@@ -60,4 +63,34 @@ End Interface
 ''' </summary>
 <CLSCompliant(False)> Public Interface IObj
     Property Info() As ObjInfo
+End Interface
+
+
+''' <summary>
+''' A command with an image for the menus.
+''' </summary>
+Public Interface IComIcon
+    ReadOnly Property Icon() As System.Drawing.Bitmap
+End Interface
+
+
+''' <summary>
+''' A command that builds an object from points; snapping reads the object built so far.
+''' </summary>
+Public Interface IComObjectConstructor
+    ReadOnly Property ObjectUnderConstruction() As Object
+End Interface
+
+
+''' <summary>
+''' A command that selects objects: it keeps the current selection and doesn't run on top of the object selector.
+''' </summary>
+Public Interface IComObjectSelector
+End Interface
+
+
+''' <summary>
+''' A command that changes objects: it runs on top of another command only where that one's AllowComObjectModifierStack allows.
+''' </summary>
+Public Interface IComObjectModifier
 End Interface

@@ -5,7 +5,7 @@
 <CLSCompliant(False)> Public Class PWUndoRedo
     Implements UndoRedo.IUndoRedo
 
-    Public Sub AddUndoRedo(ByVal ChangedObject As Object, ByVal ChangedProperty As String, ByVal OldValue As Object, ByVal NewValue As Object, ByVal Description As String) Implements UndoRedo.IUndoRedo.AddUndoRedo
+    Public Sub AddUndoRedo(ByVal ChangedObject As Object, ByVal ChangedProperty As String, ByVal OldValue As Object, ByVal NewValue As Object, ByVal Description As String)
         ' Fixed slot layout: 0 object, 1 property name, 2 old value, 3 new value. Undo and Redo
         ' read these exact indexes.
         Dim Data(3) As Object

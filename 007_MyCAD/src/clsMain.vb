@@ -447,8 +447,8 @@ Public Class clsMain
         Dim cms As New ContextMenuStrip
         Dim tsmi As ToolStripMenuItem
 
-        ' The default indexer called with False returns the category names.
-        Dim aryCategories() As String = mCommands(False)
+        ' Categories called with False returns the category names, unsorted.
+        Dim aryCategories() As String = mCommands.Categories(False)
 
         'Repeat
         tsmi = CType(cms.Items.Add("Repeat Last Command"), ToolStripMenuItem)
@@ -692,6 +692,21 @@ Public Class clsMain
     End Sub
     Public Sub MouseLeave()
         mHoverTimer.Enabled = False
+    End Sub
+    Public Sub MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+        mpntLastMouseMove = New PointF(e.X, e.Y)
+        ' Each move restarts the hover delay.
+        mHoverTimer.Enabled = False
+        mHoverTimer.Enabled = True
+        If TypeOf CurrentCommand Is IComInput Then
+            Try
+                CType(CurrentCommand, IComInput).MouseMove(e)
+            Catch ex As Exception
+                RaiseEvent TextOut("Cancelling current command due to error: " & ex.Message)
+                ComCancel()
+            End Try
+        End If
+        CheckStartObjectSnapThread()
     End Sub
     Public Sub ComCancel()
         If Not CurrentCommand Is Nothing Then
@@ -1035,11 +1050,11 @@ Public Class clsMain
             Canvas.DrawLine(pnDash, CSng(lngCurrent.Point1.X), CSng(lngCurrent.Point1.Y), CSng(lngCurrent.Point2.X), CSng(lngCurrent.Point2.Y))
         ElseIf TypeOf ExtensionObject Is Circle Then
             Dim cirCurrent As New ObjCircle(Me, CType(ExtensionObject, Circle))
-            cirCurrent.Draw(Canvas, pnDash, Nothing)
+            cirCurrent.Draw(Canvas, pnDash, mZoomPanHandler)
         ElseIf TypeOf ExtensionObject Is Arc Then
             Dim arcCurrent As New ObjArc(Me, CType(ExtensionObject, Arc))
             arcCurrent.Info.CustomPen = pnDash
-            arcCurrent.Draw(Canvas, Nothing)
+            arcCurrent.Draw(Canvas, mZoomPanHandler)
         End If
     End Sub
     Public Function ZP() As ZoomPanHandler

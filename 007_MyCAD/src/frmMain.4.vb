@@ -66,7 +66,7 @@ Partial Public Class frmMain
         'Create a new CAD object class
         mMainClass = New clsMain(New GraphicsHandler.GraphicsHandler(picCanvas, 5))
         'Set the smoothing mode
-        mMainClass.GraphicsHandler.SmoothingMode = CType(IIf(My.Settings.AntiAlias, SmoothingMode.AntiAlias, SmoothingMode.None), SmoothingMode)
+        mMainClass.GraphicsHandler.SmoothingMode = CType(IIf(My.Settings.AntiAlias, Drawing2D.SmoothingMode.AntiAlias, Drawing2D.SmoothingMode.None), Drawing2D.SmoothingMode)
 
         ' 1.3) Register the events for zoompercentchange
         AddHandler mMainClass.ZP.ZoomPercentChanged, AddressOf Me.ZoomPercentChanged
@@ -326,8 +326,8 @@ Partial Public Class frmMain
             SnapTo_ = Me.mMainClass.ObjectSnapHandler.SnapTo
         End If
 
-        mnuToolsObjectSnapEnd.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.End)
-        mnuToolsObjectSnapMid.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.Mid)
+        mnuToolsObjectSnapEnd.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.Endpoint)
+        mnuToolsObjectSnapMid.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.Midpoint)
         mnuToolsObjectSnapCenter.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.Center)
         mnuToolsObjectSnapQuadrant.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.Quadrant)
         mnuToolsObjectSnapNearest.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.Nearest)
@@ -341,7 +341,7 @@ Partial Public Class frmMain
         mnuToolsObjectSnapObjectExtension.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.ObjectExtension)
         mnuToolsObjectSnapSnapPointExtension.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.SnapPointExtension)
 
-        mnuToolsObjectSnapRadiusAroundSnapPoint.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.RadiusAroundSnapPointSetting)
+        mnuToolsObjectSnapRadiusAroundSnapPoint.Checked = SnapTo_.Type(Geometry.Objects.Handlers.Snap.SnapTypes.RadiusAroundSnapPoint)
     End Sub
 
     Private Sub mnuToolsObjectSnapIntersectionPoints_DropDownOpening(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsObjectSnapIntersectionPoints.DropDownOpening
@@ -375,7 +375,7 @@ Partial Public Class frmMain
     Private Sub mnuToolsObjectSnapEnd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsObjectSnapEnd.Click
         'Nothing Changes in the handler, so just perform the click for each
         If mblnSnapMenuItemsAreInContextMenu Then
-            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(Geometry.Objects.Handlers.Snap.SnapTypes.End, False, True)
+            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(Geometry.Objects.Handlers.Snap.SnapTypes.Endpoint, False, True)
         Else
             tsbSnapEnd.PerformClick()
         End If
@@ -388,7 +388,7 @@ Partial Public Class frmMain
     Private Sub mnuToolsObjectSnapMid_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsObjectSnapMid.Click
         'Nothing Changes in the handler, so just perform the click for each
         If mblnSnapMenuItemsAreInContextMenu Then
-            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(Geometry.Objects.Handlers.Snap.SnapTypes.Mid, False, True)
+            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(Geometry.Objects.Handlers.Snap.SnapTypes.Midpoint, False, True)
         Else
             tsbSnapMid.PerformClick()
         End If

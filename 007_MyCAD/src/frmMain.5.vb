@@ -74,7 +74,7 @@ Partial Public Class frmMain
 
     Private Sub mnuToolsObjectSnapSnapPointExtension_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsObjectSnapSnapPointExtension.Click
         If mblnSnapMenuItemsAreInContextMenu = True Then
-            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.PointExtension, True, True)
+            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.SnapPointExtension, True, True)
         Else
             tsbSnapPointExtension.PerformClick()
         End If
@@ -82,7 +82,7 @@ Partial Public Class frmMain
 
     Private Sub mnuToolsObjectSnapRadiusAroundSnapPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsObjectSnapRadiusAroundSnapPoint.Click
         If mblnSnapMenuItemsAreInContextMenu = True Then
-            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.RadiusAroundPoint, True, True)
+            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.RadiusAroundSnapPoint, True, True)
         Else
             tsbSnapRadiusAroundPoint.PerformClick()
         End If
@@ -114,7 +114,7 @@ Partial Public Class frmMain
                 ' TemporarySnapTo can be Nothing before any temporary snap is chosen. A NoSnap
                 ' temporary snap is created first so the angle has somewhere to be stored.
                 If mMainClass.ObjectSnapHandler.TemporarySnapTo Is Nothing Then
-                    mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.NoSnap, False, False)
+                    mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.None, False, False)
                 End If
                 mMainClass.ObjectSnapHandler.TemporarySnapTo.AngleSetting = datAngle
             Else
@@ -208,7 +208,7 @@ Partial Public Class frmMain
         End If
         CMS.Items.Add(New ToolStripSeparator())
         CMS.Items.Add("&None")
-        If mMainClass.ObjectSnapHandler.UsingTemporarySnapTo = True AndAlso mMainClass.ObjectSnapHandler.TemporarySnapTo.Type(SnapTypes.NoSnap) = True Then
+        If mMainClass.ObjectSnapHandler.UsingTemporarySnapTo = True AndAlso mMainClass.ObjectSnapHandler.TemporarySnapTo.Type(SnapTypes.None) = True Then
             ' Count - 1 is the "&None" item just added. Adding a string returns a
             ' ToolStripMenuItem, so the cast holds.
             DirectCast(CMS.Items(CMS.Items.Count - 1), ToolStripMenuItem).Checked = True
@@ -283,7 +283,7 @@ Partial Public Class frmMain
         If e.ClickedItem.Text = "Clear R&elative Objects" Then
             mMainClass.ObjectSnapHandler.ClearRelativeObjects()
         ElseIf e.ClickedItem.Text = "&None" Then
-            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.NoSnap, False, False)
+            mMainClass.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.None, False, False)
         ElseIf e.ClickedItem.Text = "&Cancel Temporary Snap" Then
             mMainClass.ObjectSnapHandler.Reset(True)
         End If
@@ -575,6 +575,15 @@ Partial Public Class frmMain
 
     Private Sub picCanvas_Click(sender As Object, e As System.EventArgs) Handles picCanvas.Click
 
+    End Sub
+
+    Private Sub picCanvas_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles picCanvas.MouseMove
+        mpntLastMouseMove = e.Location
+        mMainClass.MouseMove(sender, e)
+        ' Show the mouse position in drawing coordinates
+        Dim pntMouse As PointF = mMainClass.ZP.APIn(e.Location)
+        tslMousePosX.Text = Format(pntMouse.X, "0.00")
+        tslMousePosY.Text = Format(pntMouse.Y, "0.00")
     End Sub
 
     Private Sub picCanvas_MouseLeave(sender As Object, e As System.EventArgs) Handles picCanvas.MouseLeave

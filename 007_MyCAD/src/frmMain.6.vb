@@ -47,9 +47,9 @@ Partial Public Class frmMain
         Dim mnu As Object
         Select Case e.ClickedItem.Name
             Case "tsbSnapEnd"
-                type = Geometry.Objects.Handlers.Snap.SnapTypes.End
+                type = Geometry.Objects.Handlers.Snap.SnapTypes.Endpoint
             Case "tsbSnapMid"
-                type = Geometry.Objects.Handlers.Snap.SnapTypes.Mid
+                type = Geometry.Objects.Handlers.Snap.SnapTypes.Midpoint
             Case "tsbSnapCenter"
                 type = Geometry.Objects.Handlers.Snap.SnapTypes.Center
             Case "tsbSnapQuadrant"
@@ -71,9 +71,9 @@ Partial Public Class frmMain
             Case "tsbSnapObjectExtension"
                 type = Geometry.Objects.Handlers.Snap.SnapTypes.ObjectExtension
             Case "tsbSnapPointExtension"
-                type = Geometry.Objects.Handlers.Snap.SnapTypes.PointExtension
+                type = Geometry.Objects.Handlers.Snap.SnapTypes.SnapPointExtension
             Case "tsbSnapRadiusAroundPoint"
-                type = Geometry.Objects.Handlers.Snap.SnapTypes.RadiusAroundPoint
+                type = Geometry.Objects.Handlers.Snap.SnapTypes.RadiusAroundSnapPoint
         End Select
 
         ' Buttons not listed above, such as tsbSnap, leave type at 0 and are handled elsewhere.
@@ -282,5 +282,11 @@ Partial Public Class frmMain
         End If
 
     End Sub
+
+    Protected Overrides Function ProcessDialogChar(ByVal charCode As Char) As Boolean
+        ' Mnemonics answer to Alt alone, as on Windows; other characters go to the command line.
+        If (Control.ModifierKeys And Keys.Alt) = 0 Then Return False
+        Return MyBase.ProcessDialogChar(charCode)
+    End Function
 
 End Class
