@@ -1,0 +1,38 @@
+Imports MyCAD
+Imports Geometry.Objects
+
+''' <summary>
+''' A drawing as frmMain sets it up: clsMain on a GraphicsHandler over a PictureBox, fed typed input.
+''' </summary>
+Public Class TestDrawing
+    Public ReadOnly Canvas As New PictureBox With {.Size = New Size(400, 300)}
+    Public ReadOnly Main As clsMain
+    Public ReadOnly Output As New List(Of String)
+
+    Public Sub New()
+        Main = New clsMain(New GraphicsHandler.GraphicsHandler(Canvas, 5))
+        AddHandler Main.TextOut, Sub(Text As String) Output.Add(Text)
+    End Sub
+
+    ''' <summary>Types each entry at the command line, as Enter does.</summary>
+    Public Sub Type(ParamArray Entries() As String)
+        For Each Entry As String In Entries
+            Main.ComIn(Entry)
+        Next
+    End Sub
+
+    Public Function Lines() As List(Of ObjLine)
+        Return Main.Objects.OfType(Of ObjLine)().ToList()
+    End Function
+End Class
+
+Public Class DrawTests
+    <Fact>
+    Public Sub LineFromTwoTypedPoints()
+        Dim d As New TestDrawing
+        d.Type("line", "0,0", "100,50")
+        Dim l As ObjLine = Assert.Single(d.Lines())
+        Assert.Equal(New PointD(0, 0), l.Point1)
+        Assert.Equal(New PointD(100, 50), l.Point2)
+    End Sub
+End Class
