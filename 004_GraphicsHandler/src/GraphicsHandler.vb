@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Drawing.Drawing2D
 
 ''' <summary>
-''' Draws into an offscreen 24bpp bitmap and copies it onto a canvas on request, with optional
+''' Draws into an offscreen 32bpp RGB bitmap (Mono's libgdiplus fails to draw some 24bpp sizes on screen) and copies it onto a canvas on request, with optional
 ''' overlays added to a copy.
 ''' </summary>
 Public Class GraphicsHandler
@@ -35,7 +35,7 @@ Public Class GraphicsHandler
 
             mSize = value
             ' Each new size starts a blank buffer, so Regen tells listeners to redraw.
-            mBitmap = New Bitmap(mSize.Width, mSize.Height, Imaging.PixelFormat.Format24bppRgb)
+            mBitmap = New Bitmap(mSize.Width, mSize.Height, Imaging.PixelFormat.Format32bppRgb)
             mGraphics = Graphics.FromImage(mBitmap)
             mGraphics.SmoothingMode = SmoothingMode
             RaiseEvent Regen()
