@@ -101,22 +101,7 @@ Public Class ColorPickerUITypeEditor
 
         If e.Index = -1 OrElse e.Index >= Items.Count Then Exit Sub
 
-        Dim strItem As String
-        Dim intTextLeft As Integer = e.Bounds.X
-
-        If TypeOf Items(e.Index) Is ColorPickerItem Then
-            ' A swatch of the color, then its name to the right of it.
-            Dim rectSwatch As New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, 20, e.Bounds.Height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(CType(Items(e.Index), ColorPickerItem).Color), rectSwatch)
-            e.Graphics.DrawRectangle(Pens.Black, rectSwatch)
-
-            intTextLeft = rectSwatch.Right + 4
-            strItem = CType(Items(e.Index), ColorPickerItem).Name
-        Else
-            strItem = CType(Items(e.Index), String)
-        End If
-
-        e.Graphics.DrawString(strItem, e.Font, New SolidBrush(e.ForeColor), intTextLeft, e.Bounds.Y)
+        ColorPickerCommon.DrawItem(Items(e.Index), e)
     End Sub
 
     Private Sub ColorPickerUITypeEditor_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
