@@ -92,6 +92,7 @@ Namespace ImportExport.HPGL
                         Pen = False
                         If NoLine = True Then 'Output a Point object since NoLine = True 
                             Output.Add(New PointObject(LastPoint))
+                            NoLine = False
                         End If
                         ' PU with coordinates only moves the pen; no object is produced.
                         Dim tmp As PointD() = GetPoints(Lines(Scan), ScaleFactor, Relative, LastPoint)
