@@ -171,6 +171,8 @@ Public Class ComDXFOut : Inherits ComBase
         Dim SW As StreamWriter = Nothing
         Try
             SW = New StreamWriter(SFD.FileName)
+            ' Lines end in CrLf like each entity's DXFData, so DXFFileReader can split the file.
+            SW.NewLine = vbNewLine
 
             ' Every DXF group is two lines: the group code, then its value.
             SW.WriteLine(" 0")

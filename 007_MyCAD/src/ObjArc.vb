@@ -23,6 +23,7 @@ Public Class ObjArc
             mInfo = Value
         End Set
     End Property
+    <Xml.Serialization.XmlIgnore()> _
     Public Property Group() As GroupHandler.Group Implements GroupHandler.IGroupable.Group
         Get
             Return mGroup

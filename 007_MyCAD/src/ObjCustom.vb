@@ -41,6 +41,7 @@ Public Class ObjLine
         End Set
     End Property
 
+    <Xml.Serialization.XmlIgnore()> _
     Public Property Group() As Group Implements IGroupable.Group
         Get
             Return mGroup
@@ -141,6 +142,7 @@ Public Class ObjPoint
         End Set
     End Property
 
+    <Xml.Serialization.XmlIgnore()> _
     Public Property Group() As Group Implements IGroupable.Group
         Get
             Return mGroup
