@@ -103,10 +103,10 @@ Public Class FileTests
     <Fact>
     Public Sub ImportMyCADAddsTheFilesObjectsAndGroups()
         Dim f = TempFile(".mycad")
-        ComSaveAs.SaveFile(f, ComSaveAs.GenerateFileData(Drawn().Main))
         Dim d As New TestDrawing
         d.Type("point", "5,5", "")
         Try
+            ComSaveAs.SaveFile(f, ComSaveAs.GenerateFileData(Drawn().Main))
             Answer(f)
             d.Type("mycadin")
             Assert.Contains("MyCAD file imported. 4 objects imported.", d.Output)
@@ -169,10 +169,10 @@ Public Class FileTests
     <Fact>
     Public Sub RecentFilesListsOpenedFileReopensItAndLastsToNextStart()
         Dim f = TempFile(".mycad"), menu As New ToolStripMenuItem
-        ComSaveAs.SaveFile(f, ComSaveAs.GenerateFileData(Drawn().Main))
         Dim d As New TestDrawing
         d.Main.RecentFiles = New RecentFiles.RecentFiles(10, menu)
         Try
+            ComSaveAs.SaveFile(f, ComSaveAs.GenerateFileData(Drawn().Main))
             ComOpen.OpenFile(d.Main, f)
             d.Type("new")
             menu.DropDownItems(0).PerformClick()
@@ -188,8 +188,8 @@ Public Class FileTests
     <Fact>
     Public Sub PropertiesOfASavedDrawingRunsThroughTheShell()
         Dim f = TempFile(".mycad")
-        ComSaveAs.SaveFile(f, ComSaveAs.GenerateFileData(Drawn().Main))
         Try
+            ComSaveAs.SaveFile(f, ComSaveAs.GenerateFileData(Drawn().Main))
             Shell.Shell.ShowProperties(f)
         Finally
             File.Delete(f)
@@ -199,8 +199,8 @@ Public Class FileTests
     <Fact>
     Public Sub OpeningAFileThatIsNotADrawingReportsAnErrorAndKeepsTheDrawing()
         Dim d = Drawn(), f = TempFile(".mycad")
-        File.WriteAllText(f, "not a drawing")
         Try
+            File.WriteAllText(f, "not a drawing")
             Assert.StartsWith("Error occurred whilst opening file:", ComOpen.OpenFile(d.Main, f))
             Assert.Equal(4, d.Main.Objects.Count)
         Finally
