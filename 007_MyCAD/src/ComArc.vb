@@ -112,6 +112,8 @@
                 AvailableCommands.Add(New ComAvailable("Invert", "Invert Arc Direction", True, True))
                 Me.Prompt_("Enter end point or angle of arc" & Me.MainClass.FormatOfAngleOrPointOrConstructorInput() & " or " & AvailableCommands.GenerateAvailableCommandString)
                 mstrComPos = "CSE EndPoint"
+            Else
+                Me.NotifyInvalidInput()
             End If
         ElseIf mstrComPos = "CSE EndPoint" Then
             Dim ptEnd As Geometry.Objects.PointD
@@ -160,6 +162,8 @@
                 Me.MainClass.OverlayObjects.Remove(mArc)
                 Me.MainClass.GraphicsHandler.Present()
                 mstrComPos = "CSE EndPoint Length"
+            Else
+                Me.NotifyInvalidInput()
             End If
         ElseIf mstrComPos = "CSE EndPoint Sweep" Then
             If IsNumeric(Command) = True Then

@@ -138,9 +138,9 @@ Public Class ComByTangent
 
 				mstrComPos = "LinePT_O1_OS"
 			ElseIf mstrComPos = "LinePT_O1_OS" Then
-				' TangentObjectTypes(False) limits this selection to CircleArcBase, and only a
-				' Circle produces solutions here.
-				If TypeOf (mObject1) Is Circle Then
+				' TangentObjectTypes(False) limits this selection to CircleArcBase; an arc is
+				' taken as its whole circle.
+				If TypeOf (mObject1) Is CircleArcBase Then
 					mObjects = Geometry.Objects.Line.ByPointCircle(mPoint1, mObject1)
 
 					SelectSolutions()

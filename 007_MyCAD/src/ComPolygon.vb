@@ -81,7 +81,7 @@ Public Class ComPolygon : Inherits ComInputBase : Implements IComIcon, UndoRedo.
         Dim Point As PointD
         If mstrComPos = "SideCount" Then          '****************************************
             'Enter number of sides
-            If IsNumeric(Command) Then
+            If IsNumeric(Command) AndAlso Not Is2DPoint(Command, Point) Then
                 ' Fewer than three sides cannot close a shape. The step stays at SideCount so
                 ' the count can be entered again.
                 If CInt(Command) < 3 Then Say("Minimum number of sides is 3.") : Exit Sub
@@ -186,6 +186,10 @@ ReGetPoly:
                 mPreviewCircle = Nothing
                 mLines = Nothing
                 Finished_()
+            ElseIf IsNumeric(Command) Then
+                mPreviewCircle.Radius = CDec(Command)
+                LostFocus()
+                GoTo ReGetPoly
             Else
                 NotifyInvalidInput()
             End If

@@ -137,6 +137,8 @@ AnotherRadius:
                     mCircle.Center = ln.Midpoint
                     mCircle.Radius = ln.Length / 2
                     Finish()
+                Else
+                    NotifyInvalidInput()
                 End If
             Case "tHree_point"
                 If ComCommon.Is2DPoint(Command, Pnt) Then
