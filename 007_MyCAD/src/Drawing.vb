@@ -471,7 +471,10 @@ Add:
                 ElseIf Command = "Done" Then
                     ' The undo item keeps this very ArrayList, so the field is set to Nothing
                     ' afterwards rather than cleared, which would empty the undo data.
-                    If marlPoints.Count <> 0 Then MainClass.UndoRedo.Add(New UndoRedo.UndoRedoItem("Create Point(s)", marlPoints, Me))
+                    If marlPoints.Count <> 0 Then
+                        MainClass.UndoRedo.Add(New UndoRedo.UndoRedoItem("Create Point(s)", marlPoints, Me))
+                        MainClass.IsSaved = False
+                    End If
                     marlPoints = Nothing
                     Finished_()
                 Else

@@ -22,6 +22,7 @@ Public Class DrawTests
         d.Type("point", "10,10", "@5,5", "@0,-20", "")
         Dim pts = d.Main.Objects.OfType(Of ObjPoint)().Select(Function(p) p.Location).ToList()
         Assert.Equal({New PointD(10, 10), New PointD(15, 15), New PointD(15, -5)}, pts)
+        Assert.False(d.Main.IsSaved)
         d.Type("undo")
         Assert.Empty(d.Main.Objects)
     End Sub
