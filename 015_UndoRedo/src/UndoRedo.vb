@@ -101,6 +101,7 @@ Public Class UndoRedo
         For Each ri As UndoRedoItem In Items
             lst.Items.Add(ri.Description)
         Next
+        lst.Font = dd.Font
         lst.Size = New Size(200, lst.ItemHeight * Math.Min(Items.Count, 10))
 
         AddHandler lst.MouseMove, Sub(sender As Object, e As MouseEventArgs)
@@ -119,7 +120,6 @@ Public Class UndoRedo
                                     dd.Close()
                                 End Sub
         AddHandler dd.Closed, Sub(sender As Object, e As ToolStripDropDownClosedEventArgs)
-                                  dd.Dispose()
                                   Callback(intPicked)
                               End Sub
 
