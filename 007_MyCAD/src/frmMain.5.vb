@@ -339,6 +339,11 @@ Partial Public Class frmMain
 
         ' Save setting
         My.Settings.spcMain_SplitterDistance = spcMain.SplitterDistance
+        ' Mono saves a setting still at its default as an empty value, which loads back as
+        ' Color.Empty, 0 or False; giving each setting its own value makes it save what it holds.
+        For Each Setting As System.Configuration.SettingsPropertyValue In My.Settings.PropertyValues
+            Setting.PropertyValue = Setting.PropertyValue
+        Next
         ToolStripHandler.ToolStripHandler.SaveSettings(tsc, "")
         ToolStripHandler.ToolStripHandler.SaveToggleStates(tsSnap, "")
 
@@ -478,9 +483,9 @@ Partial Public Class frmMain
         ' Zoom in at mouse point
         Dim pnt As Point
 
-        ' e.X and e.Y are relative to the form, so they are converted through screen coordinates
-        ' into canvas coordinates.
-        pnt = picCanvas.PointToClient(Me.PointToScreen(New Point(e.X, e.Y)))
+        ' The cursor's screen position is converted into canvas coordinates; Mono gives e.X and
+        ' e.Y relative to the control under the cursor, not to the form.
+        pnt = picCanvas.PointToClient(Control.MousePosition)
         ' Wheel movement outside the canvas is ignored. The bounds are inclusive, so the right and
         ' bottom edges also count.
         If pnt.X >= 0 AndAlso pnt.Y >= 0 AndAlso pnt.X <= picCanvas.Width AndAlso pnt.Y <= picCanvas.Height Then
