@@ -1,6 +1,9 @@
 Imports MyCAD
 Imports Geometry.Objects
 
+' WinForms and GDI+ under Mono are not safe to drive from several test threads at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A drawing as frmMain sets it up: clsMain on a GraphicsHandler over a PictureBox, fed typed input.
 ''' </summary>
