@@ -981,16 +981,16 @@ Public Class clsMain
                             Case RelativeObjectTypes.Tangent
                                 DashPattern = New Single() {5, 7}
                                 DrawSnapExtensionObject(Graphics, ObjectReference.RelativeObject, DashPattern, My.Settings.SnapTangentColor)
-                            Case RelativeObjectTypes.Perpendicular
+                            Case RelativeObjectTypes.Perpendicular, RelativeObjectTypes.ObjectExtension
                                 DashPattern = New Single() {3, 7}
                                 DrawSnapExtensionObject(Graphics, ObjectReference.RelativeObject, DashPattern, My.Settings.SnapObjectExtensionColor)
-                            Case RelativeObjectTypes.Perpendicular_Point
+                            Case RelativeObjectTypes.Perpendicular_Point, RelativeObjectTypes.SnapPointExtension
                                 DashPattern = New Single() {2, 7}
                                 DrawSnapExtensionObject(Graphics, ObjectReference.RelativeObject, DashPattern, My.Settings.SnapSnapPointExtensionsColor)
-                            Case RelativeObjectTypes.Intersect
+                            Case RelativeObjectTypes.Intersect, RelativeObjectTypes.RadiusAroundSnapPoint
                                 DashPattern = New Single() {2, 7}
                                 DrawSnapExtensionObject(Graphics, ObjectReference.RelativeObject, DashPattern, My.Settings.SnapSnapPointExtensionsColor)
-                            Case RelativeObjectTypes.SelectedObject
+                            Case RelativeObjectTypes.SelectedObject, RelativeObjectTypes.InfiniteLine, RelativeObjectTypes.Points Or RelativeObjectTypes.Lines
                                 DashPattern = New Single() {5, 7}
                                 DrawSnapExtensionObject(Graphics, ObjectReference.RelativeObject, DashPattern, My.Settings.ObjectColor)
                         End Select

@@ -71,9 +71,9 @@ Public Class ComSnapAngledLine : Inherits ComInputBase : Implements IComIcon
             Dim Line As Line
             If IsNumeric(Command) Then        'angle
                 ' A numeric entry is taken as an angle from mP1, not as a point.
-                Line = New Line(mP1, Geometry.Angle.D(CDec(Command)), 10)
+                Line = New Line(mP1, Geometry.Angle.D(CDec(Command)), 10, False)
             ElseIf Is2DPointOrConstructor(Command, mP1, Point) Then
-                Line = New Line(mP1, Point)
+                Line = New Line(mP1, Point, False)
             Else
                 NotifyInvalidInput() : Exit Sub
             End If

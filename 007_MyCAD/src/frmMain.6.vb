@@ -40,7 +40,10 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub tsSnap_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tsSnap.ItemClicked
+    Private Sub tsSnap_ItemClicked(ByVal sender As Object, ByVal ea As System.EventArgs) Handles tsbSnapEnd.Click, tsbSnapMid.Click, tsbSnapCenter.Click, tsbSnapQuadrant.Click, tsbSnapNearest.Click, tsbSnapNode.Click, tsbSnapIntersection.Click, tsbSnapPerpendicular.Click, tsbSnapTangent.Click, tsbSnapAngle.Click, tsbSnapParallel.Click, tsbSnapObjectExtension.Click, tsbSnapPointExtension.Click, tsbSnapRadiusAroundPoint.Click
+        ' Each button's Click, not the strip's ItemClicked: under Mono, PerformClick (the Tools menu
+        ' items, the saved toggle states) raises only Click.
+        Dim e As New ToolStripItemClickedEventArgs(CType(sender, ToolStripItem))
         ' Text boxes, drop-downs and other non-button items on the strip are ignored here.
         If Not TypeOf e.ClickedItem Is ToolStripButton Then Exit Sub
         Dim type As Geometry.Objects.Handlers.Snap.SnapTypes = 0

@@ -69,9 +69,9 @@ Namespace Objects.Handlers
 
         Public ReadOnly Property IsSnapped() As Boolean
             Get
-                ' A temporary SnapTo lets CheckForSnaps run while snapping is disabled, but this
-                ' property still reports False then, so DrawSnap draws nothing for those snaps.
-                If Not mblnSnapEnabled Then Return False
+                ' A temporary SnapTo lets CheckForSnaps run while snapping is disabled, and its
+                ' snaps count then too.
+                If Not mblnSnapEnabled AndAlso mTempSnapTo Is Nothing Then Return False
                 Return mblnIsSnapped
             End Get
         End Property
