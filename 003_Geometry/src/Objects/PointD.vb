@@ -377,9 +377,9 @@ Namespace Objects
 
             Dim tCutLine As New Line(Me, Line.Angle + Angle.D(90), 10)
             ' tCutLine runs from this point perpendicular to Line, so its intersection with Line
-            ' is the foot of the perpendicular.
+            ' (both taken as full lines, as the cut may stop short) is the foot of the perpendicular.
             Dim tPoints As New IntersectionPointList
-            tPoints = LineLine(Line, tCutLine)
+            tPoints = LineLine(Line, tCutLine, True)
             ' Twice the distance to the foot lands the same distance on the far side. Example:
             ' (0,2) mirrored across the x axis has its foot at (0,0); moving 4 toward it gives
             ' (0,-2).
