@@ -88,6 +88,7 @@ Public Class ComScale
                 ScaleOverlayObjects(pntMouse)
                 mpntLastMouseMove = pntMouse
             End If
+            Exit Sub
         End If
 
         If mstrComPos = "BasePoint" Then
