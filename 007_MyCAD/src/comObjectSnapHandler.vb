@@ -69,7 +69,7 @@ Public Class ComSnapAngledLine : Inherits ComInputBase : Implements IComIcon
         ElseIf mstrComPos = "P2" Then   '*********************************
             'Enter anglular line end
             Dim Line As Line
-            If IsNumeric(Command) Then        'angle
+            If IsNumeric(Command) AndAlso Not Is2DPoint(Command, Point) Then        'angle
                 ' A numeric entry is taken as an angle from mP1, not as a point.
                 Line = New Line(mP1, Geometry.Angle.D(CDec(Command)), 10, False)
             ElseIf Is2DPointOrConstructor(Command, mP1, Point) Then
@@ -184,7 +184,7 @@ Public Class ComSnapCircle : Inherits ComInputBase : Implements IComIcon
             'Enter circle end
             Dim Circle As Circle
             ' A numeric entry is the radius itself.
-            If IsNumeric(Command) Then        'radius
+            If IsNumeric(Command) AndAlso Not Is2DPoint(Command, Point) Then        'radius
                 Circle = New Circle(mP1, CDec(Command))
             ElseIf Is2DPointOrConstructor(Command, mP1, Point) Then
                 ' A point gives the radius as its distance from the center, and constructor

@@ -76,13 +76,16 @@ Public Class SnapTests
 
     <Fact>
     Public Sub AngledSnapLineReachesBeyondItsFirstTenUnits()
-        Dim d As New TestDrawing
-        d.Main.ObjectSnapHandler.SnapEnabled = True
-        d.Main.ObjectSnapHandler.SnapTo(SnapTypes.Nearest) = True
-        d.Type("line", "300,150", "'als", "20,20", "45")
-        PickNear(d, 120, 120)
-        Dim p As PointD = LastLine(d).Point2
-        Assert.Equal(CDbl(p.X), CDbl(p.Y), 6)
+        ' The guide's direction as an angle, or as a second point (which is no angle, though IsNumeric takes "40,40" for a number).
+        For Each Direction As String In {"45", "40,40"}
+            Dim d As New TestDrawing
+            d.Main.ObjectSnapHandler.SnapEnabled = True
+            d.Main.ObjectSnapHandler.SnapTo(SnapTypes.Nearest) = True
+            d.Type("line", "300,150", "'als", "20,20", Direction)
+            PickNear(d, 120, 120)
+            Dim p As PointD = LastLine(d).Point2
+            Assert.Equal(CDbl(p.X), CDbl(p.Y), 6)
+        Next
     End Sub
 
     <Fact>
