@@ -15,15 +15,25 @@ Public Class FileTests
         Return Path.Combine(Path.GetTempPath(), "FileTests-" & Guid.NewGuid().ToString("N") & Extension)
     End Function
 
-    ''' <summary>Answers the next modal dialog (file dialog or message box): types Text into its focused box, then presses its default button.</summary>
+    ''' <summary>Answers the next modal dialog (file dialog or message box): types Text into its focused box, then presses its default button.
+    ''' Whatever stays open after that (the dialog refusing the answer, or a message box it raised) is cancelled, so a test fails instead of hanging.</summary>
     Private Shared Sub Answer(Optional Text As String = Nothing)
+        ' Mono's file dialog opens in the folder it last used, else in ~/Desktop, and refuses to save while that folder is missing.
+        Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Desktop"))
+        Dim Answered As Form = Nothing
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
+                               If Answered IsNot Nothing AndAlso Not Application.OpenForms.Cast(Of Form)().Contains(Answered) Then t.Dispose() : Return
                                Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
                                If f Is Nothing Then Return
-                               t.Dispose()
-                               If Text IsNot Nothing Then f.ActiveControl.Text = Text
-                               CType(f.AcceptButton, Button).PerformClick()
+                               If Answered Is Nothing Then
+                                   Answered = f
+                                   If Text IsNot Nothing Then f.ActiveControl.Text = Text
+                                   ' Clicked from the message loop, not inside this tick, so the timer goes on ticking under a message box it raises.
+                                   f.BeginInvoke(New MethodInvoker(AddressOf CType(f.AcceptButton, Button).PerformClick))
+                               Else
+                                   f.DialogResult = DialogResult.Cancel
+                               End If
                            End Sub
         t.Start()
     End Sub

@@ -110,7 +110,9 @@ Public Class ViewTests
         Dim f As New frmSplash(True)
         f.Show()
 
-        Assert.Equal("Version 1.0.0.0", Control(Of Label)(f, "lblVersion").Text)
+        ' The version of the program that runs: MyCAD.exe when started, the test runner here.
+        Dim Program As Reflection.Assembly = If(Reflection.Assembly.GetEntryAssembly(), GetType(clsMain).Assembly)
+        Assert.Equal("Version " & Program.GetName().Version.ToString, Control(Of Label)(f, "lblVersion").Text)
     End Sub
 
     <Fact>
