@@ -96,15 +96,7 @@ Public Class ColorPickerComboBox
 #End Region
 
     Protected Sub GenerateItems()
-        Items.Clear()
-
-        For Each cpi As ColorPickerItem In mColorItems
-            Items.Add(cpi)
-        Next cpi
-
-        If mblnAllowCustom Then
-            Items.Add(mstrCustomItemText)
-        End If
+        ColorPickerCommon.GenerateItems(Items, mColorItems, mblnAllowCustom, mstrCustomItemText)
     End Sub
 
 #Region " Event Handlers "
@@ -143,39 +135,12 @@ Public Class ColorPickerComboBox
 
 #End Region
 
-    ' Selects the first row of the same ARGB value. With none, the color goes
-    ' into a single "Custom" row at the end of ColorItems.
     Private Sub SelectColor(ByVal Color As Color)
-        Dim i As Integer
+        Dim i As Integer = ColorPickerCommon.IndexOfColor(Color, mColorItems, mblnAllowCustom, mblnContainsCustomColor)
 
-        For i = 0 To (mColorItems.Count - 1)
-            If mColorItems(i).Color.ToArgb = Color.ToArgb Then
-                SelectedIndex = i
-
-                Exit For
-            End If
-        Next i
-        If i = mColorItems.Count Then
-            If Not mblnAllowCustom Then
-                Exit Sub
-            End If
-
-            Dim cpi As New ColorPickerItem(Color, "Custom")
-
-            If Not mblnContainsCustomColor Then
-                mColorItems.Add(cpi)
-
-                mblnContainsCustomColor = True
-            Else
-                ' Relies on the custom item still being the last element.
-                mColorItems.Item(mColorItems.Count - 1) = cpi
-            End If
-
-            ' Items ends with the custom entry text, so the custom color is
-            ' second to last. It is selected after the collection changes, since
-            ' a Changed event rebuilds Items and clears the selection.
-            SelectedIndex = Items.Count - 2
-        End If
+        ' Selected after the collection changes, since a Changed event rebuilds
+        ' Items and clears the selection.
+        If i <> -1 Then SelectedIndex = i
     End Sub
 
 End Class

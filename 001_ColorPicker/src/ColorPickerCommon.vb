@@ -1,10 +1,12 @@
 '---------------------------------------------------------------------------
 ' ColorPickerCommon.vb
-' -- Fills a color list with the named colors and draws its rows.
+' -- Fills a color list with the named colors, builds, finds and draws its
+'    rows.
 '---------------------------------------------------------------------------
 
 
 Imports System
+Imports System.Collections
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports MyCollections
@@ -26,6 +28,44 @@ Public Class ColorPickerCommon
             End If
         Next kc
     End Sub
+
+    ' Refills a list's rows: the colors, then the custom entry text when
+    ' custom colors are allowed. An index in Items is also one in ColorItems.
+    Public Shared Sub GenerateItems(ByVal Items As IList, ByVal ColorItems As EventRaisingCollection(Of ColorPickerItem), ByVal AllowCustom As Boolean, ByVal CustomItemText As String)
+        Items.Clear()
+
+        For Each cpi As ColorPickerItem In ColorItems
+            Items.Add(cpi)
+        Next cpi
+
+        If AllowCustom Then
+            Items.Add(CustomItemText)
+        End If
+    End Sub
+
+    ' Returns the row of the first color of the same ARGB value. With none,
+    ' the color goes into a single "Custom" row at the end of ColorItems and
+    ' that row comes back, or -1 when custom colors are not allowed.
+    Public Shared Function IndexOfColor(ByVal Color As Color, ByVal ColorItems As EventRaisingCollection(Of ColorPickerItem), ByVal AllowCustom As Boolean, ByRef ContainsCustomColor As Boolean) As Integer
+        For i As Integer = 0 To (ColorItems.Count - 1)
+            If ColorItems(i).Color.ToArgb = Color.ToArgb Then Return i
+        Next i
+
+        If Not AllowCustom Then Return -1
+
+        Dim cpi As New ColorPickerItem(Color, "Custom")
+
+        If Not ContainsCustomColor Then
+            ColorItems.Add(cpi)
+
+            ContainsCustomColor = True
+        Else
+            ' Relies on the custom item still being the last element.
+            ColorItems.Item(ColorItems.Count - 1) = cpi
+        End If
+
+        Return ColorItems.Count - 1
+    End Function
 
     ' Draws a list row: a ColorPickerItem as a swatch of the color with its
     ' name to the right of it, anything else (the custom entry) as its text.
