@@ -47,7 +47,7 @@ Public Module Shell
         sei.lpVerb = "properties"
         ShellExecuteEx(sei)
     End Sub
-    Public Sub Execute(Optional strOperation As String = "open", Optional strFile As String = Nothing, Optional strParameters As String = Nothing, Optional strDirectory As String = "", Optional bytWindowState As Byte = 1)
+    Public Sub Execute(Optional strOperation As String = "open", Optional strFile As String = Nothing, Optional strParameters As String = "", Optional strDirectory As String = "", Optional bytWindowState As Byte = 1)
         ' In VB a Nothing string equals "", so an omitted directory also lands here.
         If strDirectory = "" Then
             ' Keeps text through the last backslash, e.g. "C:\Docs\a.txt" gives "C:\Docs\"; a

@@ -207,6 +207,11 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ShellExecuteWithItsDefaultsReachesTheShell()
+        Shell.Shell.Execute("open", "notes.txt")
+    End Sub
+
+    <Fact>
     Public Sub OpeningAFileThatIsNotADrawingReportsAnErrorAndKeepsTheDrawing()
         Dim d = Drawn(), f = TempFile(".mycad")
         Try
