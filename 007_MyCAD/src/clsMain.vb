@@ -719,8 +719,9 @@ Public Class clsMain
                 ' When the object selector was pushed by RequestObjectSelect for another command,
                 ' cancelling it also cancels that command through the recursive call below. The
                 ' flag set here makes Com_Finished skip RegainedFocus on the requester, which is
-                ' about to be cancelled. "*Cancelled." is then printed once, by the outer call.
-                Dim blnInternal As Boolean = (CurrentCommand Is mObjectSelector AndAlso mblnInternalSelectRequest)
+                ' about to be cancelled. "*Cancelled." is then printed once, by the outer call. A
+                ' quick-select has no command below it, so it is cancelled as a command of its own.
+                Dim blnInternal As Boolean = (CurrentCommand Is mObjectSelector AndAlso mblnInternalSelectRequest AndAlso mComStack.Count > 1)
                 mblnInternalSelectRequestCancel = blnInternal
                 If Not blnInternal Then RaiseEvent TextOut("*Cancelled.")
 

@@ -136,6 +136,20 @@ Public Class EditTests
     End Sub
 
     ''' <summary>
+    ''' Issue 13: Esc on the quick-select that a click on empty canvas starts must not leave the next selector skipping its command.
+    ''' </summary>
+    <Fact>
+    Public Sub EraseAfterAnEscapedQuickSelect()
+        Dim d As TestDrawing = TwoLines()
+
+        d.Main.MouseDown(d.Canvas, New MouseEventArgs(MouseButtons.Left, 1, 390, 10, 0))
+        d.Main.ComCancel()
+        d.Type("erase", "50,0", "")
+        Assert.Single(d.Lines())
+        Assert.Contains("1 objects erased.", d.Output)
+    End Sub
+
+    ''' <summary>
     ''' The property grid writes through the wrapper's property descriptor; the change must be undoable.
     ''' </summary>
     <Fact>
