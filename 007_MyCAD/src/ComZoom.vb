@@ -68,7 +68,7 @@
 
     Public Overrides Sub ComIn(ByVal Command As String)
         ' In "Start" the raw input becomes the state, so it must match a Case label exactly;
-        ' anything else reaches Case Else.
+        ' anything else reaches Case Else, which goes back to "Start".
         If mstrComPos = "Start" Then
             mstrComPos = Command
 
@@ -177,6 +177,7 @@
 
             Case Else
                 NotifyInvalidInput()
+                mstrComPos = "Start"
         End Select
     End Sub
 

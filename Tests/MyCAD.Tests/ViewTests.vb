@@ -26,6 +26,14 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub ZoomTakesAnOptionAfterABadOne()
+        Dim d As New TestDrawing
+        d.Type("zoom", "abc", "P", "200")
+        Assert.Equal(200.0F, d.Main.ZP.ZoomPercentage, 3)
+        Assert.Null(d.Main.CurrentCommand)
+    End Sub
+
+    <Fact>
     Public Sub DragUpwardsZoomsIn()
         Dim d As New TestDrawing
         d.Type("zoom", "")
