@@ -423,6 +423,8 @@ Public Class ComHPGLOut : Inherits ComBase
         Dim SW As StreamWriter = Nothing
         Try
             SW = New StreamWriter(SFD.FileName)
+            ' IN ends in CrLf like each object's HPGLCommands.
+            SW.NewLine = vbNewLine
             SW.WriteLine("IN")
 
             For Each Obj As Geometry.ImportExport.HPGL.IHPGL In MainClass.Objects

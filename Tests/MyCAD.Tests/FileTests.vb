@@ -159,6 +159,7 @@ Public Class FileTests
     <Fact>
     Public Sub HPGLOutThenInGivesBackObjects()
         Dim d = Drawn(), f = TempFile(".plt")
+        CType(d.Main.Objects(0), ObjLine).Point1 = New PointD(10, 20)
         Try
             Answer(f)
             d.Type("hpglout")
@@ -169,6 +170,7 @@ Public Class FileTests
             i.Type("hpglin")
             Assert.Contains("HPGL file imported.", i.Output)
             Assert.Equal("ObjLine,ObjCircle,ObjArc,ObjPoint", TypeNames(i))
+            Assert.Equal(New PointD(10, 20), CType(i.Main.Objects(0), ObjLine).Point1)
             Assert.Equal(New PointD(100, 0), CType(i.Main.Objects(0), ObjLine).Point2)
             Assert.Equal(20.0, CDbl(CType(i.Main.Objects(1), ObjCircle).Radius), 6)
         Finally
