@@ -67,6 +67,24 @@ Public Class LibraryTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Issue 14: a file with LF line ends; each relative pair goes on from the pair before it; a clockwise arc leaves the pen at its end.
+    ''' </summary>
+    <Fact>
+    Public Sub HpglReadsLfLinesRelativePairsAndClockwiseArcs()
+        Dim objects As ArrayList = HPGL.GenerateObjects(Join({"IN;", "PU0,0;", "PR;", "PD400,0,0,400;", "PA;", "PU1200,0;", "AA1200,400,-90;", "PD2000,0;"}, vbLf) & vbLf)
+
+        Assert.Equal({"Line", "Line", "Arc", "Line"}, objects.Cast(Of Object)().Select(Function(o) o.GetType().Name))
+        AssertPoint(10, 0, CType(objects(1), Line).Point1)
+        AssertPoint(10, 10, CType(objects(1), Line).Point2)
+        Dim arc As Arc = objects(2)
+        AssertPoint(30, 10, arc.Center)
+        Assert.Equal(180D, arc.StartAngle.Degrees, 6)
+        Assert.Equal(270D, arc.EndAngle.Degrees, 6)
+        AssertPoint(20, 10, CType(objects(3), Line).Point1)
+        AssertPoint(50, 0, CType(objects(3), Line).Point2)
+    End Sub
+
     <Fact>
     Public Sub Is2DPointReadsXCommaYAndNothingElse()
         Dim p As PointD

@@ -34,13 +34,15 @@ Namespace ImportExport.HPGL
         ''' <returns>ArrayList containing the result of the conversion.</returns>
         Public Function GenerateObjects(ByVal FileData As String, Optional ByVal ScaleFactor As Integer = 40) As ArrayList
             Dim tFileData As String = FileData
+            ' Every line end, CR LF or a lone LF, becomes CR LF first.
+            tFileData = Replace(Replace(tFileData, ChrW(13) & ChrW(10), ChrW(10)), ChrW(10), ChrW(13) & ChrW(10))
             ' Order matters. A ";" already followed by CR LF becomes one CR LF first, and only
             ' then do the remaining ";" split commands. For example, "PU0,0;PD10,10;" plus CR LF
             ' becomes "PU0,0", "PD10,10".
             tFileData = Replace(tFileData, ";" & ChrW(13) & ChrW(10), ChrW(13) & ChrW(10))
             tFileData = Replace(tFileData, ";", ChrW(13) & ChrW(10))
 
-            ' Only CR LF pairs separate commands; a lone line feed stays inside the command text.
+            ' CR LF pairs separate commands.
             Dim Lines As String() = Split(tFileData, ChrW(13) & ChrW(10))
 
             Dim Scan As Integer
@@ -78,9 +80,9 @@ Namespace ImportExport.HPGL
                     Case "PR" 'Relative data
                         Relative = True
                         If Len(Lines(Scan)) <= 2 Then Continue For
-                        ' Every pair in one PR command is offset from the position before the
-                        ' command, not from the previous pair. At (1, 1) with ScaleFactor 40,
-                        ' "PR40,0,40,0" gives (2, 1) twice.
+                        ' Every pair in one PR command is offset from the pen position after the
+                        ' pair before it. At (1, 1) with ScaleFactor 40, "PR40,0,40,0" gives (2, 1)
+                        ' then (3, 1).
                         For Each Point As PointD In GetPoints(Lines(Scan), ScaleFactor, True, LastPoint)
                             If Pen = True Then
                                 Output.Add(New Line(LastPoint, Point, True))
@@ -119,10 +121,11 @@ Namespace ImportExport.HPGL
                         Dim tLineData As String() = LineData(Lines(Scan))
                         Dim tPoint As New PointD(CDec(tLineData(0)) / ScaleFactor, CDec(tLineData(1)) / ScaleFactor)
                         Dim StartAngle As Angle = Angle.BetweenPoints(tPoint, LastPoint, True)
-                        'Arcs are always set anticlockwise
-                        Output.Add(New Arc(tPoint, LineLen(tPoint, LastPoint), StartAngle, StartAngle + Angle.D(CDec(tLineData(2)), False)))
-                        ' LastPoint is not changed, so the next command starts from the pen
-                        ' position before the arc.
+                        Dim EndAngle As Angle = StartAngle + Angle.D(CDec(tLineData(2)), False)
+                        'Arcs are always set anticlockwise, so a negative (clockwise) sweep runs from its end to its start
+                        Output.Add(If(CDec(tLineData(2)) < 0, New Arc(tPoint, LineLen(tPoint, LastPoint), EndAngle, StartAngle), New Arc(tPoint, LineLen(tPoint, LastPoint), StartAngle, EndAngle)))
+                        ' The pen ends at the arc's end point, where the next command starts.
+                        LastPoint = PointD.ByStartAngleLength(tPoint, EndAngle, LineLen(tPoint, LastPoint))
                         NoLine = False
                     Case "AR" 'Arc Relative
                         Dim tLineData As String() = LineData(Lines(Scan))
@@ -131,7 +134,9 @@ Namespace ImportExport.HPGL
                         Dim tPoint2 As PointD = tPoint + LastPoint
                         'Arcs are always set anticlockwise
                         Dim StartAngle As Angle = Angle.BetweenPoints(tPoint2, LastPoint, True)
-                        Output.Add(New Arc(tPoint2, LineLen(tPoint2, LastPoint), StartAngle, StartAngle + Angle.D(CDec(tLineData(2)), False)))
+                        Dim EndAngle As Angle = StartAngle + Angle.D(CDec(tLineData(2)), False)
+                        Output.Add(If(CDec(tLineData(2)) < 0, New Arc(tPoint2, LineLen(tPoint2, LastPoint), EndAngle, StartAngle), New Arc(tPoint2, LineLen(tPoint2, LastPoint), StartAngle, EndAngle)))
+                        LastPoint = PointD.ByStartAngleLength(tPoint2, EndAngle, LineLen(tPoint2, LastPoint))
                         NoLine = False
                     Case "CI" 'Circle
                         Dim tLineData As String() = LineData(Lines(Scan))
@@ -177,8 +182,9 @@ Namespace ImportExport.HPGL
                 Dim tPoint As New PointD(CDec(tLineData(Scan)) / ScaleFactor, CDec(tLineData(Scan + 1)) / ScaleFactor)
                 Dim tPointO As Object = tPoint 'To stop premature casting
                 If Relative = True Then 'Co-ordinates adjusted to make them relative
-                    ' Every pair is offset from the same LastPoint passed in.
+                    ' Every pair is offset from the pair before it, the first from the LastPoint passed in.
                     tPointO = CType(tPointO, PointD) + CType(LastPoint, PointD)
+                    LastPoint = tPointO
                 End If
                 Output(CInt(Scan / 2)) = CType(tPointO, PointD)
             Next Scan
