@@ -272,18 +272,18 @@ Partial Public Class frmMain
         'Ensure the temporary snap helpers are in all 3 places
         MakeSureSnapHelpersAreInToolsMenu()
 
-        ' Adding an item to another ToolStripItemCollection takes it out of the one that held it.
-        ' So these Adds pull the items back out of the context menu, and the Add order sets their
-        ' order at the end of the Tools menu.
+        ' Setting Owner takes an item out of the strip that held it and adds it to the new one.
+        ' So these pull the items back out of the context menu, and their order sets the order at
+        ' the end of the Tools menu.
         If mblnSnapMenuItemsAreInContextMenu Then
             'Move menu items back to the Tool Menu
-            mnuToolsObjectSnap.DropDownItems.Add(mnuToolsObjectSnapObjectPoints)
-            mnuToolsObjectSnap.DropDownItems.Add(mnuToolsObjectSnapIntersectionPoints)
-            mnuToolsObjectSnap.DropDownItems.Add(mnuToolsObjectSnapRelativePoints)
+            mnuToolsObjectSnapObjectPoints.Owner = mnuToolsObjectSnap.DropDown
+            mnuToolsObjectSnapIntersectionPoints.Owner = mnuToolsObjectSnap.DropDown
+            mnuToolsObjectSnapRelativePoints.Owner = mnuToolsObjectSnap.DropDown
             ' The separator is moved along with the items, so the Tools menu keeps its divider
             ' before the helpers.
-            mnuToolsObjectSnap.DropDownItems.Add(mnuToolsObjectSnapSep2)
-            mnuToolsObjectSnap.DropDownItems.Add(mnuToolsObjectSnapHelpers)
+            mnuToolsObjectSnapSep2.Owner = mnuToolsObjectSnap.DropDown
+            mnuToolsObjectSnapHelpers.Owner = mnuToolsObjectSnap.DropDown
 
             ' These items are enabled whenever the snap items are back in the Tools menu.
             mnuToolsObjectSnapSnapPointExtension.Enabled = True
@@ -308,7 +308,7 @@ Partial Public Class frmMain
         ' The helpers are inserted only while the submenu is empty, so opening the menu again does
         ' not add them twice.
         If mnuSnapHelpers.DropDownItems.Count = 0 Then
-            InsertSnapHelpersIntoDropDownItems(mnuSnapHelpers.DropDownItems)
+            InsertSnapHelpersIntoDropDownItems(mnuSnapHelpers.DropDown)
         End If
     End Sub
     Private Sub SetSnapMenuItemChecks()

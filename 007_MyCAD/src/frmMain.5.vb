@@ -214,15 +214,15 @@ Partial Public Class frmMain
             DirectCast(CMS.Items(CMS.Items.Count - 1), ToolStripMenuItem).Checked = True
         End If
         CMS.Items.Add(New ToolStripSeparator())
-        ' Adding an existing menu item to this strip moves it out of its current owner, because a
-        ' ToolStripItem belongs to one strip at a time. These snap menu items therefore leave the
-        ' Tools menu while this context menu holds them.
-        CMS.Items.Add(mnuToolsObjectSnapObjectPoints)
-        CMS.Items.Add(mnuToolsObjectSnapIntersectionPoints)
-        CMS.Items.Add(mnuToolsObjectSnapRelativePoints)
-        CMS.Items.Add(mnuToolsObjectSnapSep2)
+        ' Setting Owner takes each snap menu item out of the Tools menu and adds it to this strip, so
+        ' the items leave the Tools menu while this context menu holds them. (Mono's Items.Add
+        ' leaves an item in its old strip as well, and it then shows blank here.)
+        mnuToolsObjectSnapObjectPoints.Owner = CMS
+        mnuToolsObjectSnapIntersectionPoints.Owner = CMS
+        mnuToolsObjectSnapRelativePoints.Owner = CMS
+        mnuToolsObjectSnapSep2.Owner = CMS
         MakeSureSnapHelpersAreInToolsMenu()
-        CMS.Items.Add(mnuToolsObjectSnapHelpers)
+        mnuToolsObjectSnapHelpers.Owner = CMS
         CMS.Items.Add(New ToolStripSeparator())
         CMS.Items.Add("&Cancel Temporary Snap")
         AddHandler CMS.ItemClicked, New ToolStripItemClickedEventHandler(AddressOf SnapCMS_ItemClicked)
@@ -686,15 +686,14 @@ Partial Public Class frmMain
         End With
     End Sub
 
-    Private Sub InsertSnapHelpersIntoDropDownItems(DropDownItems As ToolStripItemCollection)
-        With DropDownItems
-            .Add(mnuToolsObjectSnapHelpersHVLine)
-            .Add(mnuToolsObjectSnapHelpersAngledLine)
-            .Add(mnuToolsObjectSnapHelpersMidpointLine)
-            .Add(mnuToolsObjectSnapHelpersPerpendicularLine)
-            .Add(mnuToolsObjectSnapHelpersTangentLine)
-            .Add(mnuToolsObjectSnapHelpersCircle)
-        End With
+    Private Sub InsertSnapHelpersIntoDropDownItems(DropDown As ToolStripDropDown)
+        ' Setting Owner moves each helper out of the strip that held it, as ShowSnapCMS does.
+        mnuToolsObjectSnapHelpersHVLine.Owner = DropDown
+        mnuToolsObjectSnapHelpersAngledLine.Owner = DropDown
+        mnuToolsObjectSnapHelpersMidpointLine.Owner = DropDown
+        mnuToolsObjectSnapHelpersPerpendicularLine.Owner = DropDown
+        mnuToolsObjectSnapHelpersTangentLine.Owner = DropDown
+        mnuToolsObjectSnapHelpersCircle.Owner = DropDown
     End Sub
 
     Private Sub ObjectSnapHandler_StartedUsingTemporarySnapTo()

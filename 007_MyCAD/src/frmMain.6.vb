@@ -171,8 +171,8 @@ Partial Public Class frmMain
     Private Sub tsddbSnapHelpers_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsddbSnapHelpers.DropDownOpening
 
         With tsddbSnapHelpers
-            ' The helper list is built once, on the first opening.
-            If .DropDownItems.Count = 0 Then InsertSnapHelpersIntoDropDownItems(.DropDownItems)
+            ' The helpers are moved in whenever the Tools menu has taken them back.
+            If .DropDownItems.Count = 0 Then InsertSnapHelpersIntoDropDownItems(.DropDown)
         End With
 
     End Sub

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports MyCAD
 Imports Geometry.Objects
 Imports Geometry.Objects.Handlers.Snap
@@ -60,6 +61,42 @@ Public Class SnapTests
         d.Main.ObjectSnapHandler.SetTemporarySnapPoint(SnapTypes.Midpoint, False, True)
         PickNear(d, 71, 20)
         Assert.Equal(New PointD(70, 20), LastLine(d).Point2)
+    End Sub
+
+    ''' <summary>
+    ''' Issue 15: the Shift+right-click menu and the "H" drop-down borrow the Tools menu's own snap
+    ''' items. Each must be hit where its strip lays it out, and the Tools menu must get them back.
+    ''' </summary>
+    <Fact>
+    Public Sub BorrowedSnapMenuItemsCanBeClickedInEachMenu()
+        Using f As New frmMain
+            f.Show()
+            Dim Member = Function(Name As String) GetType(frmMain).GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+            Dim Main As clsMain = CType(Member("mMainClass"), clsMain)
+            Dim ObjectPoints As ToolStripMenuItem = CType(Member("mnuToolsObjectSnapObjectPoints"), ToolStripMenuItem)
+            Dim H As ToolStripDropDownButton = CType(Member("tsddbSnapHelpers"), ToolStripDropDownButton)
+            Dim Hit = Sub(Item As ToolStripItem) Assert.Same(Item, Item.Owner.GetItemAt(New Point(Item.Bounds.X + 5, Item.Bounds.Y + 5)))
+
+            Main.ComIn("line")
+            ' What Shift+right-click on the canvas runs while a point is asked for.
+            GetType(frmMain).GetMethod("ShowSnapCMS", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New Point(50, 50)})
+            Hit(ObjectPoints)
+            CType(Member("mnuToolsObjectSnapEnd"), ToolStripMenuItem).PerformClick()
+            Assert.True(Main.ObjectSnapHandler.TemporarySnapTo.Type(SnapTypes.Endpoint))
+            ObjectPoints.Owner.Hide()
+
+            CType(Member("mnuToolsObjectSnap"), ToolStripMenuItem).ShowDropDown()
+            Assert.Same(CType(Member("mnuToolsObjectSnap"), ToolStripMenuItem).DropDown, ObjectPoints.Owner)
+            Hit(ObjectPoints)
+
+            H.ShowDropDown()
+            Assert.Equal(6, H.DropDownItems.Count)
+            For Each Item As ToolStripItem In H.DropDownItems
+                Hit(Item)
+            Next
+            H.DropDownItems(0).PerformClick()
+            Assert.IsType(Of ComSnapHVLine)(Main.CurrentCommand)
+        End Using
     End Sub
 
     <Fact>
