@@ -298,6 +298,9 @@ Partial Public Class frmMain
     Private Sub frmMain_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' Set form location and size
         WindowLocation.WindowLocation.GetLocation(Me, False)
+        ' Mono's toolbar panels first lay their strips out in TabIndex order, and the scaling on
+        ' loading leaves strips out of place. Read back once more, the layout is laid out afresh.
+        ToolStripHandler.ToolStripHandler.GetSettings(tsc, "")
         spcMain.SplitterDistance = My.Settings.spcMain_SplitterDistance
 
         mMainClass.RecentFiles = New RecentFiles.RecentFiles(10, mnuFileRecentFiles, 0)

@@ -22,6 +22,10 @@ Public Class ToolStripHandler
         End Sub
 
         Protected Sub InitializeToolStrips_ProcessPanel(ByVal Panel As ToolStripPanel)
+            ' Mono sizes an auto-sized panel as if its strips flowed into rows afresh, not by the rows
+            ' it put them in, so strips fell under the content panel or over the menu bar. Not
+            ' auto-sized, the panel takes the size of its rows.
+            Panel.AutoSize = False
             Dim sizeLastToolStrip As Integer = UBound(ToolStrips)
             Dim ts As ToolStrip
             For Each ts In Panel.Controls
@@ -219,7 +223,21 @@ Public Class ToolStripHandler
     Public Shared Sub GetSettings(ByVal TSC As ToolStripContainer, Optional ByVal RegKey As String = "")
         If RegKey = "" Then RegKey = TSC.Parent.Name & "\" & TSC.Name
         Dim SettingsString As String = GetSetting(Application.ProductName, "ToolStripSettings", RegKey, "")
-        If SettingsString = "" Then Exit Sub
+        Dim ts As ToolStrip
+        If SettingsString = "" Then
+            ' Nothing saved yet: each panel's strips are put back in the designer's order. Added
+            ' again, a strip takes its panel's orientation under Mono (the designer's Dock line,
+            ' run after adding, had laid the left ones flat) and is laid out afresh.
+            Dim Panel As ToolStripPanel
+            For Each Panel In New ToolStripPanel() {TSC.TopToolStripPanel, TSC.LeftToolStripPanel, TSC.RightToolStripPanel, TSC.BottomToolStripPanel}
+                Dim PanelStrips As New ArrayList
+                Call GetSettings_ProcessPanel(Panel, PanelStrips)
+                For Each ts In PanelStrips
+                    Panel.Controls.Add(ts)
+                Next
+            Next
+            Exit Sub
+        End If
 
         Dim Settings As Array = Split(SettingsString, ";")
         ' Records sort as plain strings, so the zero-padded Left and Top put them in order of
@@ -238,7 +256,6 @@ Public Class ToolStripHandler
 
         Dim ToolStripArray As Object
         Dim i As Integer
-        Dim ts As ToolStrip
         Dim ThePanel As ToolStripPanel = Nothing
 
         For i = 0 To UBound(Settings)
