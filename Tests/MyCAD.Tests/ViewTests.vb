@@ -87,6 +87,33 @@ Public Class ViewTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' At the first start, and at a restart that reads back the layout saved on closing, every
+    ''' toolbar lies inside its panel and clear of the others, and the left ones stand upright.
+    ''' </summary>
+    <Fact>
+    Public Sub ToolbarsLieInsideTheirPanelsAtFirstStartAndRestart()
+        Try
+            DeleteSetting(Application.ProductName, "ToolStripSettings")
+        Catch ex As ArgumentException
+        End Try
+        For Start As Integer = 1 To 2
+            Dim f As New frmMain
+            f.Show()
+            Application.DoEvents()
+            Dim tsc As ToolStripContainer = Control(Of ToolStripContainer)(f, "tsc")
+            For Each Panel As ToolStripPanel In {tsc.TopToolStripPanel, tsc.LeftToolStripPanel}
+                Dim Strips As List(Of ToolStrip) = Panel.Controls.Cast(Of ToolStrip)().ToList()
+                For Each ts As ToolStrip In Strips
+                    Assert.True(Panel.ClientRectangle.Contains(ts.Bounds), ts.Name & " at " & ts.Bounds.ToString)
+                    Assert.DoesNotContain(Strips, Function(Other) Other IsNot ts AndAlso Other.Bounds.IntersectsWith(ts.Bounds))
+                Next
+            Next
+            Assert.All(tsc.LeftToolStripPanel.Controls.Cast(Of ToolStrip)(), Sub(ts) Assert.Equal(Orientation.Vertical, ts.Orientation))
+            f.Close()
+        Next
+    End Sub
+
     <Fact>
     Public Sub CommandListShowsEveryCommandWord()
         Dim d As New TestDrawing
