@@ -114,29 +114,21 @@ Namespace ImportExport.HPGL
                             Output.Add(New Line(LastPoint, Point, True))
                             LastPoint = Point
                         Next
-                    Case "AA" 'Arc Absolute
+                    Case "AA", "AR" 'Arc Absolute, Arc Relative
                         ' AA values are centre X, centre Y and the sweep. The start angle and
                         ' radius come from the centre to the current pen position. Fewer than
                         ' three values throws IndexOutOfRangeException.
                         Dim tLineData As String() = LineData(Lines(Scan))
                         Dim tPoint As New PointD(CDec(tLineData(0)) / ScaleFactor, CDec(tLineData(1)) / ScaleFactor)
+                        ' For AR the centre is given as an offset from the current pen position.
+                        If Left(Lines(Scan), 2) = "AR" Then tPoint = tPoint + LastPoint
+                        Dim Radius As Decimal = LineLen(tPoint, LastPoint)
                         Dim StartAngle As Angle = Angle.BetweenPoints(tPoint, LastPoint, True)
                         Dim EndAngle As Angle = StartAngle + Angle.D(CDec(tLineData(2)), False)
                         'Arcs are always set anticlockwise, so a negative (clockwise) sweep runs from its end to its start
-                        Output.Add(If(CDec(tLineData(2)) < 0, New Arc(tPoint, LineLen(tPoint, LastPoint), EndAngle, StartAngle), New Arc(tPoint, LineLen(tPoint, LastPoint), StartAngle, EndAngle)))
+                        Output.Add(If(CDec(tLineData(2)) < 0, New Arc(tPoint, Radius, EndAngle, StartAngle), New Arc(tPoint, Radius, StartAngle, EndAngle)))
                         ' The pen ends at the arc's end point, where the next command starts.
-                        LastPoint = PointD.ByStartAngleLength(tPoint, EndAngle, LineLen(tPoint, LastPoint))
-                        NoLine = False
-                    Case "AR" 'Arc Relative
-                        Dim tLineData As String() = LineData(Lines(Scan))
-                        Dim tPoint As New PointD(CDec(tLineData(0)) / ScaleFactor, CDec(tLineData(1)) / ScaleFactor)
-                        ' For AR the centre is given as an offset from the current pen position.
-                        Dim tPoint2 As PointD = tPoint + LastPoint
-                        'Arcs are always set anticlockwise
-                        Dim StartAngle As Angle = Angle.BetweenPoints(tPoint2, LastPoint, True)
-                        Dim EndAngle As Angle = StartAngle + Angle.D(CDec(tLineData(2)), False)
-                        Output.Add(If(CDec(tLineData(2)) < 0, New Arc(tPoint2, LineLen(tPoint2, LastPoint), EndAngle, StartAngle), New Arc(tPoint2, LineLen(tPoint2, LastPoint), StartAngle, EndAngle)))
-                        LastPoint = PointD.ByStartAngleLength(tPoint2, EndAngle, LineLen(tPoint2, LastPoint))
+                        LastPoint = PointD.ByStartAngleLength(tPoint, EndAngle, Radius)
                         NoLine = False
                     Case "CI" 'Circle
                         Dim tLineData As String() = LineData(Lines(Scan))
