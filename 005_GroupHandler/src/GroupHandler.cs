@@ -38,7 +38,6 @@ namespace GroupHandler
 
 
 			Group g = new Group();
-			ArrayList groups = new ArrayList();
 			foreach (IGroupable o in Objects)
 			{
 				if (o.Group == null)
@@ -46,12 +45,11 @@ namespace GroupHandler
 					o.Group = g;
 					g.Add(o);
 				}
-				else if (!groups.Contains(o.Group))
+				else if (GetHighestParentGroup(o.Group) != g)
 				{
 					Group o_parent = GetHighestParentGroup(o.Group);
 					o_parent.ParentGroup = g;
 					g.Add(o_parent);
-					groups.Add(o.Group);
 				}
 			}
 

@@ -45,6 +45,26 @@ public class GroupHandlerTests
         Assert.Same(outer, GH.GetHighestParentGroup(a.Group));
     }
 
+    /// <summary>
+    /// Issue 20: the program hands in every member of the picked groups. A group over a group that
+    /// holds another group joins each top group once; before, the middle group's top, the new
+    /// group, was made its own parent, and the next look-up of a top group never ended.
+    /// </summary>
+    [Fact]
+    public void GroupingTwoLevelsOfGroupsJoinsEachTopGroupOnce()
+    {
+        Item a = new(), b = new(), c = new(), d = new();
+        GH.GroupObjects(new object[] { a, b });
+        Group middle = GH.GroupObjects(new object[] { a, b, c });
+
+        Group outer = GH.GroupObjects(new object[] { a, b, c, d });
+
+        Assert.Null(outer.ParentGroup);
+        Assert.Equal(new object[] { middle, d }, outer.ToArray());
+        GH.Ungroup(outer);
+        Assert.Same(middle, GH.GetHighestParentGroup(c.Group));
+    }
+
     [Fact]
     public void UngroupMovesMembersUpOneLevel()
     {
