@@ -62,8 +62,8 @@ End Class
             For Each ca As ComAvailable In Me       'Exact match
                 If UCase(Command) = GetUCaseChars(ca.Command) Then Return ca
             Next
-            For Each ca As ComAvailable In ehs      'Find best match
-                If LCase(ca.Command) Like LCase(Command) & "*" Then Return ca
+            For Each ca As ComAvailable In ehs      'Find best match; a number is meant as typed
+                If Not IsNumeric(Command) AndAlso LCase(ca.Command) Like LCase(Command) & "*" Then Return ca
             Next
             Return Nothing
         End If

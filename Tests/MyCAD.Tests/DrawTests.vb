@@ -197,4 +197,15 @@ Public Class DrawTests
         Dim circles = d.Main.Objects.OfType(Of ObjCircle)().ToList()
         Assert.Equal(4D, circles(1).Radius)
     End Sub
+
+    ''' <summary>
+    ''' Issue 21: a number that begins the default (1 of 10, 3 of 30) is taken as typed.
+    ''' </summary>
+    <Fact>
+    Public Sub ANumberThatBeginsTheDefaultIsTakenAsTyped()
+        Dim d As New TestDrawing
+        d.Type("circle", "0,0", "10", "circle", "50,0", "1", "circle", "100,0", "D", "30", "circle", "200,0", "D", "3")
+        Dim circles = d.Main.Objects.OfType(Of ObjCircle)().ToList()
+        Assert.Equal({10D, 1D, 15D, 1.5D}, circles.Select(Function(c) CDec(c.Radius)))
+    End Sub
 End Class
