@@ -45,11 +45,14 @@ namespace GroupHandler
 					o.Group = g;
 					g.Add(o);
 				}
-				else if (GetHighestParentGroup(o.Group) != g)
+				else
 				{
 					Group o_parent = GetHighestParentGroup(o.Group);
-					o_parent.ParentGroup = g;
-					g.Add(o_parent);
+					if (o_parent != g)
+					{
+						o_parent.ParentGroup = g;
+						g.Add(o_parent);
+					}
 				}
 			}
 
