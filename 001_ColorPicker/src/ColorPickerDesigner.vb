@@ -61,7 +61,7 @@ Public Class ColorPropertyConverter
     End Function
 
     Public Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
-        If destinationType Is GetType(ColorProperty) Then
+        If destinationType Is GetType(String) Then
             Return True
         Else
             Return MyBase.CanConvertTo(context, destinationType)
@@ -153,7 +153,9 @@ Public Class UIColorPicker
         Dim colP As ColorProperty = CType(e.Value, ColorProperty)
         Dim col As Color = CType(colP.GetAppropriateColor(), Color)
 
-        e.Graphics.FillRectangle(New SolidBrush(col), e.Bounds)
+        Using br As New SolidBrush(col)
+            e.Graphics.FillRectangle(br, e.Bounds)
+        End Using
     End Sub
 
 End Class
