@@ -61,16 +61,19 @@ Public Class ConnectedObjects
             For i As Integer = 0 To AllObjects.Count - 1
                 ' The previous connection is passed so that an end of the current object that is
                 ' already joined is not joined again.
-                LastConnection = GetConnection(CurrentObject, AllObjects(i), LastConnection, Leniancy)
+                Dim FoundConnection As Connection = GetConnection(CurrentObject, AllObjects(i), LastConnection, Leniancy)
                 'if successful, add to the list
-                If Not LastConnection Is Nothing Then
+                If Not FoundConnection Is Nothing Then
                     If blnSearching = False Then
                         mObjects.Add(CurrentObject)
-                        mConnections.Add(LastConnection)
+                        mConnections.Add(FoundConnection)
                     Else
                         mObjects.Insert(0, AllObjects(i))
-                        mConnections.Insert(0, LastConnection)
+                        Dim HeadConnection As Connection = GetConnection(CurrentObject, AllObjects(i), LastConnection, Leniancy)
+                        HeadConnection.Invert()
+                        mConnections.Insert(0, HeadConnection)
                     End If
+                    LastConnection = FoundConnection
                     CurrentObject = AllObjects(i)
 
                     ' Removing shifts the indices past i, so Continue Do restarts the scan from
@@ -87,6 +90,11 @@ Public Class ConnectedObjects
 
             If blnSearching = False Then
                 blnSearching = True
+                mObjects.Add(CurrentObject)
+                If mObjects.Count > 1 Then
+                    LastConnection = GetConnection(mObjects(0), mObjects(1), Nothing, Leniancy)
+                    LastConnection.Invert()
+                End If
                 CurrentObject = StartingObject
             Else
                 'no more lines to search for a connection with
@@ -94,9 +102,9 @@ Public Class ConnectedObjects
             End If
         Loop
         'we now have an incomplete loop, if anything, because we already have a connection between the starting point and the last object, add the last object
-        mObjects.Add(CurrentObject)
-        'now we must find the connection between this and the starting object
-        LastConnection = GetConnection(CurrentObject, mObjects(0), LastConnection, Leniancy)
+        If blnSearching = False Then mObjects.Add(CurrentObject)
+        'now we must find the connection between the last object and the starting object
+        LastConnection = GetConnection(mObjects(mObjects.Count - 1), mObjects(0), mConnections(mConnections.Count - 1), Leniancy)
         ' A closing connection is added only if the tail meets the head. This is what makes
         ' Connections.Count equal Objects.Count.
         If Not LastConnection Is Nothing Then
@@ -313,7 +321,7 @@ Error_:
             If Not f Is Nothing Then slst.Add(f)
         Next
         'if we are forming a closed loop (complete circle/rectangle etc.) then fillet the last connection also
-        If mConnections.Count = mObjects.Count Then
+        If Not mConnections Is Nothing AndAlso mConnections.Count = mObjects.Count Then
             'loop so do last connection
             Dim f As FilletInfo = PerformFillet(mObjects(mObjects.Count - 1), mObjects(0), mConnections(mConnections.Count - 1), Radius, Leniancy)
             If Not f Is Nothing Then slst.Add(f)
