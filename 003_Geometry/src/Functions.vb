@@ -395,12 +395,14 @@ Public Module Functions
 		' Removal is deferred until all pairs are compared, so indexes stay valid during the
 		' loops.
 		Dim toremove As New MyCollections.TypedArrayList(Of PointD) 'to avoid index stuff up
+		Dim marked As New System.Collections.Generic.List(Of Integer)
 		For pointnumber1 As Integer = 0 To Points.Count - 2
 			For pointnumber2 As Integer = pointnumber1 + 1 To Points.Count - 1
 				' Points already marked are still compared, so a chain A~B~C drops both B and C
 				' even if A and C lie farther apart than Leniancy. The first point of each group
 				' is kept.
-				If AE(Points.Item(pointnumber1), Points.Item(pointnumber2), Leniancy) AndAlso Not toremove.Contains(Points.Item(pointnumber2)) Then
+				If AE(Points.Item(pointnumber1), Points.Item(pointnumber2), Leniancy) AndAlso Not marked.Contains(pointnumber2) Then
+					marked.Add(pointnumber2)
 					toremove.Add(Points.Item(pointnumber2))
 				End If
 			Next
