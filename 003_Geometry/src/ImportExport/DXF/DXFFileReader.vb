@@ -62,7 +62,7 @@ Namespace ImportExport.DXF
                     ' return to its parent. The marker pair itself is not stored.
                     If data(i) Like "END*" Then
                         ' Pairs are ordered by group code before the section is left.
-                        CurrentSection.GroupCodeDataPairs.Sort()
+                        StableSortPairs(CurrentSection.GroupCodeDataPairs)
                         CurrentSection = CurrentSection.Parent
                         FoundEnd = True
                         Continue For
@@ -70,7 +70,7 @@ Namespace ImportExport.DXF
                         ' The section being left is kept so it can be sorted and can serve as the
                         ' parent or sibling anchor.
                         Dim tmp As DXFSection = CurrentSection
-                        tmp.GroupCodeDataPairs.Sort()
+                        StableSortPairs(tmp.GroupCodeDataPairs)
                         CurrentSection = New DXFSection(data(i))
                         If NewSectionReady = True Then
                             'Add section inside
@@ -115,14 +115,14 @@ Namespace ImportExport.DXF
                 End If
                 gcdp = DXFSection.GroupCodeDataPairs(40)
                 If gcdp IsNot Nothing Then
-                    tmpLineType.TotalPatternLength = CSng(gcdp.Data)
+                    tmpLineType.TotalPatternLength = Single.Parse(gcdp.Data, Globalization.CultureInfo.InvariantCulture)
                 End If
                 ' Every code 49 pair is one dash element. This is an empty array, never Nothing,
                 ' when there are none.
                 Dim gcdpa() As DXFGroupCodeDataPair = DXFSection.GroupCodeDataPairs.ItemsByGroupCode(49)
                 Dim s(UBound(gcdpa)) As Single
                 For i As Integer = 0 To UBound(gcdpa)
-                    s(i) = CSng(gcdpa(i).Data)
+                    s(i) = Single.Parse(gcdpa(i).Data, Globalization.CultureInfo.InvariantCulture)
                 Next
                 ' A copy with the original signs is kept before the values below are changed.
                 tmpLineType.DXFDashPattern = CType(s.Clone, Single())
@@ -140,7 +140,7 @@ Namespace ImportExport.DXF
                 End If
                 gcdp = DXFSection.GroupCodeDataPairs(46)
                 If gcdp IsNot Nothing Then
-                    tmpLineType.ScaleValue = CSng(gcdp.Data)
+                    tmpLineType.ScaleValue = Single.Parse(gcdp.Data, Globalization.CultureInfo.InvariantCulture)
                 End If
                 mLineTypes.Add(tmpLineType)
             Next
@@ -154,6 +154,25 @@ Namespace ImportExport.DXF
                 Case Else : Return False
             End Select
         End Function
+        Private Sub StableSortPairs(ByVal pairs As DXFGroupCodeDataPairs)
+            Dim arr(-1) As DXFGroupCodeDataPair
+            For Each gcdp As DXFGroupCodeDataPair In pairs
+                ReDim Preserve arr(UBound(arr) + 1)
+                arr(UBound(arr)) = gcdp
+            Next
+            For i As Integer = 1 To UBound(arr)
+                Dim cur As DXFGroupCodeDataPair = arr(i)
+                Dim j As Integer = i - 1
+                While j >= 0 AndAlso arr(j).CompareTo(cur) > 0
+                    arr(j + 1) = arr(j)
+                    j -= 1
+                End While
+                arr(j + 1) = cur
+            Next
+            For i As Integer = 0 To UBound(arr)
+                pairs.Item(i) = arr(i)
+            Next
+        End Sub
         ''' <summary>
         ''' Returns the first line type with a matching name, or Nothing.
         ''' </summary>
