@@ -171,7 +171,7 @@ SameLines:
             ElseIf AE(Line1.Point2, Line2.Point2, Leniancy) AndAlso Not Line1.IntersectsPoint(Line2.Point1, Leniancy) AndAlso Not Line2.IntersectsPoint(Line1.Point1, Leniancy) Then
                 'The segments only meet at Line1.Point2
                 Intersections.Add(Line1.Point2)
-            ElseIf Line1.IntersectsPoint(Line2.Point1, Leniancy) AndAlso Line2.IntersectsPoint(Line1.Point1, Leniancy) Then
+            ElseIf Line1.IntersectsPoint(Line2.Point1, Leniancy) OrElse Line1.IntersectsPoint(Line2.Point2, Leniancy) OrElse Line2.IntersectsPoint(Line1.Point1, Leniancy) OrElse Line2.IntersectsPoint(Line1.Point2, Leniancy) Then
                 Intersections.InfiniteIntersections = True
             End If
             Return Intersections
@@ -184,8 +184,8 @@ SameLines:
             Dim Intersections As New IntersectionPointList
 
             Dim LineBetweenCenters As Decimal = LineLen(Circle1.Center, Circle2.Center)
-            ' Exact comparison; Leniancy is not applied to identical circles.
-            If LineBetweenCenters = 0 And Circle1.Radius = Circle2.Radius Then
+            ' Exact comparison of the centres; the radii are compared within Leniancy.
+            If LineBetweenCenters = 0 AndAlso AE(Circle1.Radius, Circle2.Radius, Leniancy) Then
                 'Circle1 and Circle2 are the same circle
                 'Infinite intersections!
                 Intersections.InfiniteIntersections = True
@@ -405,7 +405,12 @@ SameLines:
                         Overlap = False
                     End If
                 End If
-                ' When neither end of Arc2 lies within Arc1, the empty ReturnList is returned.
+                If Overlap AndAlso Not Arc1.ContainsAngle(Arc2.StartAngle, Leniancy) AndAlso Not Arc1.ContainsAngle(Arc2.EndAngle, Leniancy) AndAlso Arc2.ContainsAngle(Arc1.StartAngle, Leniancy) Then
+                    'Arc1 lies wholly within Arc2
+                    Overlap = False
+                End If
+                ' When neither end of Arc2 lies within Arc1 and Arc1 lies outside Arc2, the empty
+                ' ReturnList is returned.
                 If Overlap Then
                     Return ReturnList
                 Else
