@@ -244,8 +244,10 @@ Namespace Objects
             If ContainsAngle(ba) Then
                 Return PointD.ByStartAngleLength(Center, Angle.BetweenPoints(Center, Point, True), Radius)
             Else
-                Dim a As Angle = ba - mStartAngle
-                Dim b As Angle = mEndAngle - ba
+                Dim a As Angle = mStartAngle - ba
+                Dim b As Angle = ba - mEndAngle
+                a.Simplify(False)
+                b.Simplify(False)
                 If Math.Abs(a.Degrees) < Math.Abs(b.Degrees) Then
                     'If less than half way the sweep angle, then the start point is closest, otherwise the end point is closer
                     Return StartPoint
