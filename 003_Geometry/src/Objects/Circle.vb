@@ -273,11 +273,11 @@ Public Class Circle 'Childclass of CircleArcBase
             s &= " 0" + Chr(13) + Chr(10)
             s &= DXFEntityName + Chr(13) + Chr(10)
             s &= " 10" + Chr(13) + Chr(10)
-            s &= Me.Center.X & Chr(13) + Chr(10)
+            s &= Me.Center.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & Chr(13) + Chr(10)
             s &= " 20" + Chr(13) + Chr(10)
-            s &= Me.Center.Y & Chr(13) + Chr(10)
+            s &= Me.Center.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & Chr(13) + Chr(10)
             s &= " 40" + Chr(13) + Chr(10)
-            s &= Me.Radius & Chr(13) + Chr(10)
+            s &= Me.Radius.ToString(System.Globalization.CultureInfo.InvariantCulture) & Chr(13) + Chr(10)
             Return s
         End Get
     End Property
@@ -292,8 +292,8 @@ Public Class Circle 'Childclass of CircleArcBase
             ' PU lifts the pen and moves to the center, then CI draws a circle of the given radius
             ' around the pen position. Coordinates and radius are multiplied by ScaleFactor, so
             ' with the default 40, radius 2.5 becomes CI100.
-            s &= "PU" & Me.Center.X * ScaleFactor & " " & Me.Center.Y * ScaleFactor & Chr(13) + Chr(10)
-            s &= "CI" & Me.Radius * ScaleFactor & " " & " " & Chr(13) + Chr(10)
+            s &= "PU" & (Me.Center.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & (Me.Center.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & Chr(13) + Chr(10)
+            s &= "CI" & (Me.Radius * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & " " & Chr(13) + Chr(10)
             Return s
         End Get
     End Property
