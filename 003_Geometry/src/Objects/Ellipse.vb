@@ -135,7 +135,7 @@ Namespace Objects
 
         ''' <summary>
         ''' Uses the argument as the parameter t of (a cos t, b sin t) in the ellipse's own axes,
-        ''' then rotates that point by -mAngle about the center. For a = 4, b = 2, mAngle = 0 and t
+        ''' then rotates that point by mAngle about the center. For a = 4, b = 2, mAngle = 0 and t
         ''' = 90°, the result is (cx, cy + 2).
         ''' </summary>
         Public Function PointByAngle(ByVal Angle As Angle) As PointD
@@ -143,9 +143,9 @@ Namespace Objects
                 Dim CosAng As Double = Math.Cos(.Radians)
                 Dim SinAng As Double = Math.Sin(.Radians)
 
-                Dim CosPhi As Double = Math.Cos(-mAngle.Radians)
+                Dim CosPhi As Double = Math.Cos(mAngle.Radians)
 
-                Dim SinPhi As Double = Math.Sin(-mAngle.Radians)
+                Dim SinPhi As Double = Math.Sin(mAngle.Radians)
 
                 ' The Double result is converted back to Decimal per coordinate.
                 Dim Pt1 As New _
@@ -156,6 +156,19 @@ Namespace Objects
 
                 PointByAngle = Pt1
             End With
+        End Function
+
+        ''' <summary>
+        ''' Returns the parameter t for which PointByAngle lies on the ray from the center through
+        ''' Point.
+        ''' </summary>
+        Private Function ParameterOf(ByVal Point As PointD) As Angle
+            Dim dx As Double = Point.X - mCenter.X
+            Dim dy As Double = Point.Y - mCenter.Y
+            Dim CosPhi As Double = Math.Cos(mAngle.Radians)
+            Dim SinPhi As Double = Math.Sin(mAngle.Radians)
+            Return Angle.D(Math.Atan2((dy * CosPhi - dx * SinPhi) * mSemiMajorAxis, _
+            (dx * CosPhi + dy * SinPhi) * mSemiMinorAxis) * 180 / Math.PI)
         End Function
 
 #End Region
@@ -185,7 +198,7 @@ Namespace Objects
 
         Public Sub Mirror(ByVal Line As Line) Implements IMoveRotateScaleMirror.Mirror
             mCenter.Mirror(Line)
-            mAngle = Line.Angle + (mAngle - Line.Angle)
+            mAngle = Line.Angle - (mAngle - Line.Angle)
         End Sub
 
 #End Region
@@ -220,15 +233,15 @@ Namespace Objects
             End If
 
             If SnapTo(SnapTypes.Quadrant) Then
-                ' The four quadrant candidates sit at parameters mAngle + 0, 90, 180 and 270
+                ' The four quadrant candidates sit at parameters 0, 90, 180 and 270
                 ' degrees. No object under construction is passed, so none of them is suppressed.
-                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, mAngle + Angle.D(0), , _
+                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, Angle.D(0), , _
                 Leniancy, SnapTypes.Quadrant)
-                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, mAngle + Angle.D(90), , _
+                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, Angle.D(90), , _
                 Leniancy, SnapTypes.Quadrant)
-                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, mAngle + Angle.D(180), , _
+                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, Angle.D(180), , _
                 Leniancy, SnapTypes.Quadrant)
-                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, mAngle + Angle.D(270), , _
+                CheckSnapAnglePoint(Point, SnappedPoints, Proximity, Angle.D(270), , _
                 Leniancy, SnapTypes.Quadrant)
             End If
 
@@ -313,9 +326,9 @@ Namespace Objects
 
             If SnapTo(SnapTypes.Node) Then
                 CheckSnapPoint(Point, SnappedPoints, Proximity, FocusPoint1, _
-                SnapTypes.Center)
+                SnapTypes.Node)
                 CheckSnapPoint(Point, SnappedPoints, Proximity, FocusPoint2, _
-                SnapTypes.Center)
+                SnapTypes.Node)
             End If
 
         End Sub
@@ -363,7 +376,7 @@ Namespace Objects
         Optional ByVal Leniancy As Decimal = 0) As Boolean _
         Implements IIntersectsPoint.IntersectsPoint
 
-            Dim Nearest As PointD = PointByAngle(Angle.BetweenPoints(mCenter, Point))
+            Dim Nearest As PointD = PointByAngle(ParameterOf(Point))
             ' AE compares the two points within Leniancy.
             If AE(Nearest, Point, Leniancy) Then
                 Return True
@@ -379,11 +392,11 @@ Namespace Objects
         Optional ByVal Leniancy As Decimal = 0) As Short _
         Implements IIndicatorSign.GetIndicatorSign
 
-            ' Compares the point's distance from the center with that of the ellipse point at the
-            ' same parameter. The result is 1 when the point is farther (outside), -1 when it is
+            ' Compares the point's distance from the center with that of the ellipse point on the
+            ' same ray. The result is 1 when the point is farther (outside), -1 when it is
             ' nearer, and 0 only on exact Decimal equality.
             Dim len1 As Decimal = LineLen(mCenter, IndicatorPoint)
-            Dim ang As Angle = Angle.BetweenPoints(mCenter, IndicatorPoint)
+            Dim ang As Angle = ParameterOf(IndicatorPoint)
             Dim len2 As Decimal = LineLen(mCenter, PointByAngle(ang))
             If len1 = len2 Then
                 Return 0
@@ -418,13 +431,13 @@ Namespace Objects
                 If Index = 0 Then
                     Return New Grip(Me, Index, mCenter, GripTypes.Move)
                 ElseIf Index = 1 Then
-                    Return New Grip(Me, Index, PointByAngle(mAngle + Angle.D(0)), GripTypes.Deformation)
+                    Return New Grip(Me, Index, PointByAngle(Angle.D(0)), GripTypes.Deformation)
                 ElseIf Index = 2 Then
-                    Return New Grip(Me, Index, PointByAngle(mAngle + Angle.D(90)), GripTypes.Deformation)
+                    Return New Grip(Me, Index, PointByAngle(Angle.D(90)), GripTypes.Deformation)
                 ElseIf Index = 3 Then
-                    Return New Grip(Me, Index, PointByAngle(mAngle + Angle.D(180)), GripTypes.Deformation)
+                    Return New Grip(Me, Index, PointByAngle(Angle.D(180)), GripTypes.Deformation)
                 ElseIf Index = 4 Then
-                    Return New Grip(Me, Index, PointByAngle(mAngle + Angle.D(270)), GripTypes.Deformation)
+                    Return New Grip(Me, Index, PointByAngle(Angle.D(270)), GripTypes.Deformation)
                 Else
                     Throw New ArgumentException("Index is out of range.")
                 End If
@@ -476,8 +489,8 @@ Namespace Objects
 
         Public ReadOnly Property DXFData() As String Implements IDXF.DXFData
             Get
-                ' The point at parameter mAngle is written as group codes 11/21.
-                Dim ToExportAs As PointD = PointByAngle(mAngle)
+                ' The major axis vector, relative to the center, is written as group codes 11/21.
+                Dim ToExportAs As PointD = PointD.ByStartAngleLength(New PointD(0, 0), mAngle, mSemiMajorAxis)
 
                 Dim Data As String = ""
 
