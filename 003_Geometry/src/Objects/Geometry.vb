@@ -307,11 +307,11 @@ Namespace Objects
                 End If
             Else
                 ' Unbounded lines match when they are the same line: the same X when both are
-                ' vertical, otherwise the same angle and Y intercept.
+                ' vertical, otherwise the same gradient and Y intercept.
                 If Line1.IsVertical AndAlso Line2.IsVertical Then
                     If Line1.Point1.X = Line2.Point1.X Then Return True Else Return False
                 Else
-                    If Line1.Angle = Line2.Angle AndAlso Line1.FormulaC = Line2.FormulaC Then Return True Else Return False
+                    If Not Line1.IsVertical AndAlso Not Line2.IsVertical AndAlso Line1.Gradient = Line2.Gradient AndAlso Line1.FormulaC = Line2.FormulaC Then Return True Else Return False
                 End If
             End If
         End Operator
@@ -592,18 +592,18 @@ Namespace Objects
             Get
                 Dim Data As String = ""
                 ' Group codes 10 and 20 hold the start X and Y, and 11 and 21 hold the end.
-                ' Each code line comes before its value. Values are written in the current
+                ' Each code line comes before its value. Values are written in the invariant
                 ' culture's number format.
                 Data &= " 0" & vbCrLf
                 Data = Data & DXFEntityName & vbCrLf
                 Data &= " 10" & vbCrLf
-                Data = Data & mPoint1.X & vbCrLf
+                Data = Data & mPoint1.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data &= " 20" & vbCrLf
-                Data = Data & mPoint1.Y & vbCrLf
+                Data = Data & mPoint1.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data &= " 11" & vbCrLf
-                Data = Data & mPoint2.X & vbCrLf
+                Data = Data & mPoint2.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data &= " 21" & vbCrLf
-                Data = Data & mPoint2.Y & vbCrLf
+                Data = Data & mPoint2.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Return Data
             End Get
         End Property
