@@ -236,7 +236,7 @@ Namespace Objects.Handlers
             For Each objSnap As Snap.ISnappable In Objects
                 If TypeOf objSnap Is IIsInVicinityOf AndAlso DirectCast(objSnap, IIsInVicinityOf).IsInVicinityOf(Point, Proximity) Then
                     ' Relative objects do not produce tracking markers of their own.
-                    If TypeOf objSnap Is ISnapMarker AndAlso Not mRelativeObjects.Contains(DirectCast(objSnap, Object)) Then
+                    If TypeOf objSnap Is ISnapMarker AndAlso Not IsRelativeObject(objSnap) Then
                         DirectCast(objSnap, ISnapMarker).CheckForSnapMarker(SnapTo, marlMarkerPoints)
                     End If
                     objSnap.CheckForSnap(Point, CSng(Proximity), SnapTo, SnappedPoints, ObjectUnderConstruction, Leniancy)
@@ -251,6 +251,13 @@ Namespace Objects.Handlers
                 End If
             Next
         End Sub
+
+        Private Function IsRelativeObject(ByVal Obj As Object) As Boolean
+            For Each RelObject As RelativeObject In mRelativeObjects
+                If RelObject.RelativeObject Is Obj Then Return True
+            Next
+            Return False
+        End Function
 
         Private Sub RemoveSnaps()
             If mblnIsSnapped Then
@@ -570,6 +577,7 @@ Namespace Objects.Handlers
             If mTempSnapTo Is Nothing Then StartedUsingTemporary = True
             ' Reset clears mTempSnapTo, so the new setting is assigned only after it. The caller's
             ' SnapTo instance is stored, so later changes to it take effect here.
+            mTempSnapTo = Nothing
             Reset(True)
             mTempSnapTo = SnapPoints
             If StartedUsingTemporary Then RaiseEvent StartedUsingTemporarySnapTo()
@@ -652,6 +660,7 @@ Namespace Objects.Handlers
                     Canvas.DrawLine(SnapPen, CType(Corner.X, Single), CType(Corner.Y + DrawSize, Single), CType(Corner.X + DrawSize, Single), CType(Corner.Y, Single))
 
             End Select
+            SnapPen.Dispose()
         End Sub
 
         ''' <summary>
