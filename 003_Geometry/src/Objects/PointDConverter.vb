@@ -13,7 +13,7 @@ Namespace Objects
         Public Overrides Function CanConvertTo(ByVal context As ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
             ' ConvertTo below formats only to String itself. Every other destination is passed to
             ' the base converter.
-            If destinationType Is GetType(PointD) Then Return True
+            If destinationType Is GetType(String) Then Return True
             Return MyBase.CanConvertTo(context, destinationType)
         End Function
 
