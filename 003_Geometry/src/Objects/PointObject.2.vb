@@ -258,10 +258,10 @@ Namespace Objects
                 result &= " 0" & vbNewLine
                 result &= Me.DXFEntityName & vbNewLine
                 result &= " 10" & vbNewLine
-                ' & formats the Decimal with the current culture.
-                result &= Location.X & vbNewLine
+                ' The Decimal is formatted with the invariant culture.
+                result &= Location.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 result &= " 20" & vbNewLine
-                result &= Location.Y & vbNewLine
+                result &= Location.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 Return result
             End Get
 
