@@ -23,7 +23,7 @@ Namespace PointLists
             Dim ang As Angle = Angle.BetweenPoints(p1, p2)     ' angle from p1 to p2.
             Dim tLineLen As Decimal = Functions.LineLen(p1, p2)
             Dim Interval As Decimal
-            If DesiredPointCount = 0 Then
+            If DesiredPointCount = 0 OrElse tLineLen = 0 Then
                 Interval = 1
             Else
                 Interval = tLineLen / DesiredPointCount
