@@ -146,7 +146,7 @@ Public Class ZoomPanHandler
         ZoomCenter((mdblZoomPercentCalibration * Percent) / mdblZoom)
     End Sub
     Public Function CalibrateZoomPercent(Optional ByVal Units As String = "millimeters") As Boolean
-        Dim dlgCalibrate As New frmCalibrateZoomPercent
+        Using dlgCalibrate As New frmCalibrateZoomPercent
         dlgCalibrate.CalibrationValue = mdblZoomPercentCalibration
         dlgCalibrate.lblPrompt.Text = Replace(dlgCalibrate.lblPrompt.Text, "<units>", Units)
         If dlgCalibrate.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -157,6 +157,7 @@ Public Class ZoomPanHandler
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Sub ZoomWindow(ByVal Window As RectangleF, Optional ByVal BorderSize As Decimal = 0)
@@ -173,14 +174,13 @@ Public Class ZoomPanHandler
             ' Centres the shorter axis, e.g. canvas 400x300 and window 200x100 give zoom 2 and
             ' pan.Y reduced by 25.
             mpntPan.Y -= (mGraphicsHandler.Size.Height - Window.Height * mdblZoom) / 2 / mdblZoom
+            ' The border is in screen pixels, so it is divided by zoom to get world units.
+            mpntPan.X -= BorderSize / mdblZoom
         Else
             Zoom = (mGraphicsHandler.Size.Height - BorderSize * 2) / Window.Height
 
             mpntPan.X -= (mGraphicsHandler.Size.Width - Window.Width * mdblZoom) / 2 / mdblZoom
+            mpntPan.Y -= BorderSize / mdblZoom
         End If
-
-        ' The border is in screen pixels, so it is divided by zoom to get world units.
-        mpntPan.X -= BorderSize / mdblZoom
-        mpntPan.Y -= BorderSize / mdblZoom
     End Sub
 End Class
