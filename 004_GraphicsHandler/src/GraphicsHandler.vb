@@ -34,10 +34,19 @@ Public Class GraphicsHandler
             If value.Width = 0 Or value.Height = 0 Then Exit Property
 
             mSize = value
+            Dim OldBitmap As Bitmap = mBitmap
+            Dim OldGraphics As Graphics = mGraphics
             ' Each new size starts a blank buffer, so Regen tells listeners to redraw.
             mBitmap = New Bitmap(mSize.Width, mSize.Height, Imaging.PixelFormat.Format32bppRgb)
             mGraphics = Graphics.FromImage(mBitmap)
             mGraphics.SmoothingMode = SmoothingMode
+            ' The snap threads copy the buffer under its lock, so the old one is released under it.
+            If OldBitmap IsNot Nothing Then
+                SyncLock OldBitmap
+                    OldGraphics.Dispose()
+                    OldBitmap.Dispose()
+                End SyncLock
+            End If
             RaiseEvent Regen()
 
         End Set
@@ -131,14 +140,19 @@ Public Class GraphicsHandler
             Dim lCancel As Boolean = False
             ' Handlers draw onto the copy; setting Cancel skips the copy to Destination.
             RaiseEvent RequestOverlays(mOverlayGraphics, lCancel)
+            mOverlayGraphics.Dispose()
 
-            If lCancel Then Exit Sub
+            If lCancel Then
+                mBitmapCopy.Dispose()
+                Exit Sub
+            End If
 
         End If
 
         SyncLock Destination
             Destination.DrawImage(mBitmapCopy, 0, 0)
         End SyncLock
+        mBitmapCopy.Dispose()
 
 
     End Sub
@@ -161,6 +175,7 @@ Public Class GraphicsHandler
         ' Regen handlers run inside the Size setter, so they can redraw before Present shows the
         ' buffer.
         Size = mCanvasControl.Size
+        Me.Canvas = mCanvasControl.CreateGraphics
         Present()
 
     End Sub
