@@ -17,7 +17,7 @@ Public Class frmCalibrateZoomPercent
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        If Not IsNumeric(txtValue.Text) Then
+        If Not IsNumeric(txtValue.Text) OrElse CDbl(txtValue.Text) = 0 Then
             MsgBox("Please enter a numerical value.", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, Me.Text)
             Exit Sub
         End If
@@ -30,7 +30,9 @@ Public Class frmCalibrateZoomPercent
 
     Private Sub picCanvas_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picCanvas.Paint
 
-        e.Graphics.DrawLine(New Pen(Color.Navy, 2), CalibrationLinePadding(), 15, picCanvas.Width - CalibrationLinePadding(), 15)
+        Using linePen As New Pen(Color.Navy, 2)
+            e.Graphics.DrawLine(linePen, CalibrationLinePadding(), 15, picCanvas.Width - CalibrationLinePadding(), 15)
+        End Using
 
     End Sub
 
@@ -39,7 +41,9 @@ Public Class frmCalibrateZoomPercent
         Dim cLen As Single = picCanvas.Width - 20
         ' Caps the line at 20 cm of screen: DpiX pixels per inch times 20/2.54 inches, about 756
         ' px at 96 dpi.
-        If cLen > Me.CreateGraphics.DpiX * (20 / 2.54) Then cLen = Me.CreateGraphics.DpiX * (20 / 2.54)
+        Using g As Graphics = Me.CreateGraphics
+            If cLen > g.DpiX * (20 / 2.54) Then cLen = g.DpiX * (20 / 2.54)
+        End Using
         Return cLen
 
     End Function
