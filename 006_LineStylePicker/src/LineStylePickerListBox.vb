@@ -65,6 +65,7 @@ Public Class LineStylePickerListBox
         End Get
         Set(ByVal value As EventRaisingCollection(Of LineStylePickerItem))
             mLineStyleItems = value
+            mblnContainsCustomLineStyle = False
 
             GenerateItems()
         End Set
@@ -164,14 +165,16 @@ Public Class LineStylePickerListBox
             e.Graphics.DrawLine(p, e.Bounds.X + 2, e.Bounds.Y + _
             e.Bounds.Height - 3, e.Bounds.X + e.Bounds.Width - _
             2, e.Bounds.Y + e.Bounds.Height - 3)
+            p.Dispose()
 
             strItem = CType(Items(e.Index), LineStylePickerItem).Name
         Else
             strItem = CType(Items(e.Index), String)
         End If
 
-        e.Graphics.DrawString(strItem, e.Font, New SolidBrush(e. _
-        ForeColor), e.Bounds.X, e.Bounds.Y)
+        Using br As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(strItem, e.Font, br, e.Bounds.X, e.Bounds.Y)
+        End Using
     End Sub
 
     Private Sub ColorPicker_SelectedIndexChanged( _
@@ -181,6 +184,8 @@ Public Class LineStylePickerListBox
         If mblnAllowCustom AndAlso (SelectedIndex = (Items.Count - 1)) Then
             Dim lsfd As New CustomLineStyleDialog
 
+            If mintLastSelectedIndex >= 0 AndAlso _
+            mintLastSelectedIndex < mLineStyleItems.Count Then _
             lsfd.DashPattern = mLineStyleItems.Item(mintLastSelectedIndex). _
             DashPattern
             If (lsfd.ShowDialog() = DialogResult.OK) Then
@@ -190,6 +195,7 @@ Public Class LineStylePickerListBox
                 ' and only records it.
                 SelectedIndex = mintLastSelectedIndex
             End If
+            lsfd.Dispose()
         End If
 
         ' Runs after the dialog, so it records the row chosen or restored, never the custom
@@ -199,6 +205,7 @@ Public Class LineStylePickerListBox
 
     Private Sub mLineStyleItems_Changed() _
     Handles mLineStyleItems.Changed
+        mblnContainsCustomLineStyle = False
         GenerateItems()
     End Sub
 
@@ -234,6 +241,7 @@ Public Class LineStylePickerListBox
                 ' Relies on the custom item still being the last element.
                 mLineStyleItems.Item(mLineStyleItems.Count - 1) = lspi
             End If
+            mblnContainsCustomLineStyle = True
 
             ' Items ends with the custom entry text, so the custom style is second to last: 6
             ' styles plus the text gives index 5. It is selected after the collection changes,
