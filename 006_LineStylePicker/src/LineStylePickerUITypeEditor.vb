@@ -46,6 +46,7 @@ Public Class LineStylePickerUITypeEditor
         End Get
         Set(ByVal value As EventRaisingCollection(Of LineStylePickerItem))
             mLineStyleItems = value
+            mblnContainsCustomLineStyle = False
 
             GenerateItems()
         End Set
@@ -150,14 +151,16 @@ Public Class LineStylePickerUITypeEditor
             e.Graphics.DrawLine(p, e.Bounds.X + 2, e.Bounds.Y + _
             e.Bounds.Height - 3, e.Bounds.X + e.Bounds.Width - _
             2, e.Bounds.Y + e.Bounds.Height - 3)
+            p.Dispose()
 
             strItem = CType(Items(e.Index), LineStylePickerItem).Name
         Else
             strItem = CType(Items(e.Index), String)
         End If
 
-        e.Graphics.DrawString(strItem, e.Font, New SolidBrush(e. _
-        ForeColor), e.Bounds.X, e.Bounds.Y)
+        Using br As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(strItem, e.Font, br, e.Bounds.X, e.Bounds.Y)
+        End Using
     End Sub
 
     Private Sub LineStylePickerUITypeEditor_MouseClick( _
@@ -183,6 +186,7 @@ Public Class LineStylePickerUITypeEditor
     Private Sub ColorPicker_SelectedIndexChanged( _
     ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles Me.SelectedIndexChanged
+        If SelectedIndex = -1 Then Exit Sub
         If mblnAllowCustom AndAlso (SelectedIndex = (Items.Count - 1)) Then
             Dim lsfd As New CustomLineStyleDialog
 
