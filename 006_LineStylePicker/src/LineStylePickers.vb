@@ -151,6 +151,11 @@ Public Class LineStylePropertyConverter
             End If
         End If
 
+        If destinationType Is GetType(LineStyleProperty) AndAlso _
+        TypeOf value Is LineStyleProperty Then
+            Return value
+        End If
+
         Return MyBase.ConvertTo(context, culture, value, destinationType)
 
     End Function
@@ -265,6 +270,7 @@ Public Class UILineStylePicker
         e.Graphics.DrawLine(p, e.Bounds.X + 1, e.Bounds.Y + _
         (e.Bounds.Height \ 2), e.Bounds.X + e.Bounds.Width - _
         1, e.Bounds.Y + (e.Bounds.Height \ 2))
+        p.Dispose()
     End Sub
 
 End Class
