@@ -363,7 +363,7 @@
 
     Public Overrides Sub RegainedFocus()
         Me.RePrompt()
-        If mArc IsNot Nothing Then
+        If mArc IsNot Nothing AndAlso mstrComPos <> "CSE StartPoint" AndAlso Me.MainClass.OverlayObjects.Contains(mArc) = False Then
             Me.MainClass.OverlayObjects.Add(mArc)
             Me.MainClass.GraphicsHandler.Present()
         End If
