@@ -62,7 +62,8 @@
                     If lngInput(0).GetType IsNot rObj.GetType Then marlTransformedObjects.Add(lngInput(0))  'If the object has been transformed then add the transformed object to the transformed list
                     ' A piece made by an earlier pick in this session is no longer a net addition
                     ' once it is split again.
-                    If marlAddedObjects.Contains(rObj) Then marlAddedObjects.Remove(rObj)
+                    Dim lngWasAdded As Boolean = marlAddedObjects.Contains(rObj)
+                    If lngWasAdded Then marlAddedObjects.Remove(rObj)
                     MainClass.Objects_Remove(rObj)              'Removes the original object
                     ' rObj keeps its Group reference, and Cancel and Undo use it to put the object
                     ' back. A group left with one member is dissolved by clearing that member's
@@ -73,7 +74,7 @@
                         If lngGroup.Count = 1 Then DirectCast(lngGroup(0), GroupHandler.IGroupable).Group = Nothing
                     End If
                     marlSO.Remove(rObj)
-                    If Not marlTransformedObjects.Contains(rObj) Then marlRemovedObjects.Add(rObj)
+                    If Not marlTransformedObjects.Contains(rObj) AndAlso Not lngWasAdded Then marlRemovedObjects.Add(rObj)
                     For bytIndex As Integer = 0 To 1
                         ' The second piece may be Nothing.
                         If lngInput(bytIndex) Is Nothing Then Continue For
@@ -101,7 +102,10 @@
         For Each rObj In marlRemovedObjects
             MainClass.Objects.Add(rObj)
             Dim lngGroup As GroupHandler.Group = DirectCast(rObj, GroupHandler.IGroupable).Group
-            If lngGroup IsNot Nothing Then lngGroup.Add(rObj)
+            If lngGroup IsNot Nothing Then
+                If lngGroup.Count = 1 Then DirectCast(lngGroup(0), GroupHandler.IGroupable).Group = lngGroup
+                If Not lngGroup.Contains(rObj) Then lngGroup.Add(rObj)
+            End If
         Next rObj
         For Each rObj In marlAddedObjects
             MainClass.Objects.Remove(rObj)
@@ -182,7 +186,7 @@
                 ' A group reduced to one member had that member's link cleared on removal. Here it
                 ' is re-linked before the original rejoins.
                 If lngGroup.Count = 1 Then DirectCast(lngGroup(0), GroupHandler.IGroupable).Group = lngGroup
-                lngGroup.Add(lngObject)
+                If Not lngGroup.Contains(lngObject) Then lngGroup.Add(lngObject)
             End If
         Next lngObject
         For Each lngObject In lngData(1)   'Remove objects
