@@ -219,6 +219,7 @@ Public Class ComByTangent
 
 				MainClass.OverlayObjects.Add(mObjects(lngCount))
 			Next
+			cpnPen.Dispose()
 
 			MainClass.GraphicsHandler.Present()
 
@@ -240,6 +241,7 @@ Public Class ComByTangent
 			colObjectsCreated = New ArrayList
 
 			For lngCount = 0 To UBound(mObjects)
+				Dim cpnPreview As Pen = mObjects(lngCount).Info.CustomPen
 				' Selection flags live in mintSelectedSolutions, with solution N using the value
 				' 2^(N+1), so bit 0 is never used; for example, solutions 0 and 2 selected gives 2
 				' + 8 = 10.
@@ -252,6 +254,7 @@ Public Class ComByTangent
 
 				' Every preview is removed from the overlay, whether or not it was kept.
 				MainClass.OverlayObjects.Remove(mObjects(lngCount))
+				If Not (cpnPreview Is Nothing) Then cpnPreview.Dispose()
 			Next
 
 			' mObjects is cleared before Cancel so LostFocus does not remove the overlays a second
@@ -291,6 +294,11 @@ Public Class ComByTangent
 	Public Overrides Sub Cancel()
 		LostFocus()
 
+		If Not (mObjects Is Nothing) Then
+			For Each objPreview As Object In mObjects
+				If Not (objPreview.Info.CustomPen Is Nothing) Then objPreview.Info.CustomPen.Dispose()
+			Next
+		End If
 		mObjects = Nothing
 		mPoint1 = Nothing
 		mObject1 = Nothing
