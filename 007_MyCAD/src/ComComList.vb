@@ -19,6 +19,7 @@ Public Class ComComList
         Say("Displaying list of commands.")
         ' ShowDialog blocks until the list is closed, so Finished_ runs only after that.
         f.ShowDialog()
+        f.Dispose()
         Finished_()
     End Sub
 End Class
