@@ -87,6 +87,10 @@ Public Class ComExtend
                     'The point has not already been extended, add it to the array
                     ReDim Preserve mExtendInfo(UBound(mExtendInfo) + 1)
                     mExtendInfo(UBound(mExtendInfo)) = newExtendInfo
+                Else
+                    For Each info As ExtendInfo In mExtendInfo
+                        If info.ExtendObject Is newExtendInfo.ExtendObject AndAlso info.ExtendPointIsStartPoint = newExtendInfo.ExtendPointIsStartPoint Then info.NewPoint = newExtendInfo.NewPoint
+                    Next
                 End If
                 Say("Object extended.")
                 PromptForObject()
