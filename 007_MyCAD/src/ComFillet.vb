@@ -52,6 +52,7 @@ Imports General
 	End Sub
 
 	Public Overrides Sub Start()
+		ReDim mUndoRedo(-1)
 		AvailableCommands.Add(New ComAvailable(CStr(mdecLastRadius), CStr(mdecLastRadius), True, False))
 		Prompt_("Enter fillet radius " & AvailableCommands.GenerateAvailableCommandString)
 		mstrComPos = "FilletRadius"
