@@ -300,6 +300,8 @@ Imports Geometry.GripEditing
 				Dim og As IGrippable = DirectCast(DirectCast(g.Owner, System.ICloneable).Clone, IGrippable)
 				g.OverlayOwner = og
 				ret.Add(og)
+			Else
+				g.OverlayOwner = DirectCast(ret(ores.IndexOf(g.Owner)), IGrippable)
 			End If
 		Next
 		Return ret
