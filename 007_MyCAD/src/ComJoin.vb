@@ -150,6 +150,7 @@ Imports MyCollections
             End If
             If Group1 Is Group2 AndAlso Group1.Count > 1 Then
                 DirectCast(Result, IGroupable).Group = Group1
+                Group1.Add(Result)
             End If
         End If
 
