@@ -51,6 +51,7 @@ Imports UndoRedo
         LostFocus()
 
         MainClass.SelectedObjects.Clear()
+        If mstrComPos = "DeleteSource" Then AvailableCommands.Clear()
         ' Once the second point is entered, the mirrored copies are already in MainClass.Objects,
         ' so cancelling at the Y/N step must take them out again.
         If Not mCopiedObjects Is Nothing Then
