@@ -60,6 +60,8 @@ Public Class ComObjectSelector
         If Command = "donE" Then
             If mblnUsingSelectionWindow Then
                 MainClass.OverlayObjects.Remove(mSW)
+                mblnUsingSelectionWindow = False
+                Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
                 MainClass.GraphicsHandler.Present()
             End If
             ' A MinCount of -1 is below any count, so Done always succeeds then.
@@ -80,8 +82,7 @@ Public Class ComObjectSelector
             If frmObjectSelector Is Nothing Then
                 frmObjectSelector = New frmObjectSelector(mTypes, Me)
                 ' Right-aligns the form with the canvas, pulled left by SizeClipValue.
-                Dim ScreenLoc As Point = MainClass.GraphicsHandler.CanvasControl.Location
-                ScreenLoc += MainClass.GraphicsHandler.CanvasControl.PointToScreen(New Point(0, 0))
+                Dim ScreenLoc As Point = MainClass.GraphicsHandler.CanvasControl.PointToScreen(New Point(0, 0))
                 ScreenLoc.X += MainClass.GraphicsHandler.CanvasControl.Width - frmObjectSelector.Width
                 ScreenLoc.X -= MainClass.GraphicsHandler.SizeClipValue
                 frmObjectSelector.Location = ScreenLoc
@@ -132,13 +133,21 @@ Public Class ComObjectSelector
     End Sub
 
     Friend Sub SelectAll()
-        If mblnUsingSelectionWindow Then MainClass.OverlayObjects.Remove(mSW)
+        If mblnUsingSelectionWindow Then
+            MainClass.OverlayObjects.Remove(mSW)
+            mblnUsingSelectionWindow = False
+            Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
+        End If
         ' Selects from a snapshot of all objects, so the usual type and count rules still apply.
         TrySelectObjects(DirectCast(MainClass.Objects.Clone, ArrayList))
     End Sub
 
     Friend Sub DeselectAll()
-        If mblnUsingSelectionWindow Then MainClass.OverlayObjects.Remove(mSW)
+        If mblnUsingSelectionWindow Then
+            MainClass.OverlayObjects.Remove(mSW)
+            mblnUsingSelectionWindow = False
+            Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
+        End If
         MainClass.SelectedObjects.Clear()
         MainClass.RedrawGraphics()
         Say("0 object(s) selected.")
@@ -182,12 +191,12 @@ Public Class ComObjectSelector
         ' The whole batch is checked before anything changes, so a group or window is taken
         ' entirely or not at all. Returning True on refusal keeps the command running instead of
         ' ending it.
-        If mintMaxCount <> -1 AndAlso MainClass.SelectedObjects.Count + Objects.Count > mintMaxCount Then
+        Dim Deselecting As Boolean = (Form.ModifierKeys And Keys.Shift) <> Nothing
+        If mMode = ObjectSelectModes.SetClickedObjectAsOnly Then Deselecting = False
+        If mintMaxCount <> -1 AndAlso Not Deselecting AndAlso MainClass.SelectedObjects.Count + CountNewObjects(Objects) > mintMaxCount Then
             Say("Only " & mintMaxCount & " object(s) may be selected.")
             MainClass.GraphicsHandler.Present()
         Else
-            Dim Deselecting As Boolean = (Form.ModifierKeys And Keys.Shift) <> Nothing
-            If mMode = ObjectSelectModes.SetClickedObjectAsOnly Then Deselecting = False
             Dim xobj As Object
             For Each xobj In Objects
                 If DesiredTypes() Is Nothing OrElse General.General.IsOrInheritsType(xobj, DesiredTypes()) Then
@@ -209,6 +218,14 @@ Public Class ComObjectSelector
             If CheckAutoTerminate() Then Return False
         End If
         Return True
+    End Function
+
+    Private Function CountNewObjects(ByVal Objects As ArrayList) As Integer
+        Dim Seen As New ArrayList
+        For Each xobj As Object In Objects
+            If (DesiredTypes() Is Nothing OrElse General.General.IsOrInheritsType(xobj, DesiredTypes())) AndAlso Not MainClass.SelectedObjects.Contains(xobj) AndAlso Not Seen.Contains(xobj) Then Seen.Add(xobj)
+        Next
+        Return Seen.Count
     End Function
 
     Private Sub SelectConnected(ByVal StartObjects As ArrayList, Optional ByVal Deselect As Boolean = False)
@@ -318,9 +335,10 @@ MaxReached:
     End Sub
 
     Private Sub mSW_IDrawable_Draw(ByVal Canvas As System.Drawing.Graphics, Optional ByVal ZoomPan As ZoomPanHandler = Nothing) Handles mSW.IDrawable_Draw
-        Dim p As New Pen(My.Settings.ObjectColor)
-        If mSW.Point2.X < mSW.Point1.X Then p.DashPattern = {5, 3}
-        Canvas.DrawRectangle(p, mSW.ToRectangle(New PointAdjuster(AddressOf ZoomPan.APOut)))
+        Using p As New Pen(My.Settings.ObjectColor)
+            If mSW.Point2.X < mSW.Point1.X Then p.DashPattern = {5, 3}
+            Canvas.DrawRectangle(p, mSW.ToRectangle(New PointAdjuster(AddressOf ZoomPan.APOut)))
+        End Using
     End Sub
 
     ''' <summary>
