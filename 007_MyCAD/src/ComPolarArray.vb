@@ -74,9 +74,11 @@ Imports MyCollections
 
                 MainClass.UndoRedo.Add(New UndoRedoItem("Polar Array", arlReturn, Me))
             End If
+            frm.Dispose()
             frm = Nothing
             Say("Polar array performed.")
         Else
+            frm.Dispose()
             Say("Cancelled*")
         End If
         ' Ends the command on both OK and cancel, so the dialog appears once per run.
