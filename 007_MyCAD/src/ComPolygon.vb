@@ -286,7 +286,7 @@ ReGetPoly:
 
     Public Overrides Sub RegainedFocus()
         RePrompt()
-        If mLines Is Nothing = False Then
+        If (mLines Is Nothing = False) AndAlso (mstrComPos <> "SideLength") Then
             AddLines(MainClass.OverlayObjects)
             MainClass.OverlayObjects.Add(mPreviewCircle)
             MainClass.GraphicsHandler.Present()
