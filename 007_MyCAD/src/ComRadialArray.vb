@@ -74,9 +74,11 @@ Imports MyCollections
 
                         MainClass.UndoRedo.Add(New UndoRedoItem("Radial Array", arlObjects, Me))
                     End If
+                    frm.Dispose()
                     frm = Nothing
                     Say("Radial array performed.")
                 Else
+                    frm.Dispose()
                     Say("Cancelled*")
                 End If
                 ' Ends the command on both OK and cancel.
