@@ -100,8 +100,13 @@ Restart:
                 Next
                 MyCollections.ArrayListAdd(marlAdded, Objs)
                 ' Only the clicked object is recorded. Intermediate pieces never entered
-                ' MainClass.Objects.
-                marlRemoved.Add(ObjectClicked)
+                ' MainClass.Objects. A piece added earlier in this session is dropped from the added
+                ' list instead, so undo and redo never see it.
+                If marlAdded.Contains(ObjectClicked) Then
+                    marlAdded.Remove(ObjectClicked)
+                Else
+                    marlRemoved.Add(ObjectClicked)
+                End If
                 MainClass.Objects.Remove(ObjectClicked)
                 MyCollections.ArrayListAdd(MainClass.Objects, Objs)
                 ' When a cutting edge is itself trimmed, its pieces replace it as edges and in the
