@@ -39,7 +39,6 @@ Public Class ComDXFIn : Inherits ComBase : Implements UndoRedo.IUndoRedo
             ' step is recorded.
             If DXFFile.Sections("ENTITIES") Is Nothing Then
                 Say("No entities in DXF file to import.")
-                Finished_()
                 Exit Sub
             End If
 
