@@ -144,7 +144,7 @@
         ' The overlay objects are only created once a center has been entered.
         If mstrComPos <> "Center" Then
             mMeasureCircle.Radius = Geometry.Functions.LineLen(mMeasureCircle.Center, p)
-            pInfo = "Radius=" & Math.Round(mMeasureCircle.Radius, 2) & "°"
+            pInfo = "Radius=" & Math.Round(mMeasureCircle.Radius, 2)
             ' The radius always follows the cursor. In the "SA" step the start ray follows too,
             ' and in the "EA" step only the end ray moves.
             If mstrComPos = "SA" Then
