@@ -101,6 +101,7 @@ Public Class ObjLine
         LineColor = mInfo.GetAppropriatePen(ZoomPan)
 
         Canvas.DrawLine(LineColor, Pt1, Pt2)
+        LineColor.Dispose()
 
         ' A line that is not a segment is still drawn only between Point1 and Point2; this only
         ' writes a debug trace.
@@ -196,6 +197,7 @@ Public Class ObjPoint
         Canvas.DrawEllipse(Pen, Pt1.X - 4, Pt1.Y - 4, 8, 8)
         Canvas.DrawLine(Pen, Pt1.X, Pt1.Y - 6, Pt1.X, Pt1.Y + 6)
         Canvas.DrawLine(Pen, Pt1.X - 6, Pt1.Y, Pt1.X + 6, Pt1.Y)
+        Pen.Dispose()
     End Sub
 
     Public Overrides Function Clone() As Object
