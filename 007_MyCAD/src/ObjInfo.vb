@@ -317,6 +317,8 @@ Public Class ObjInfo
         Info.Color = Me.mColor
         Info.DrawWidth = Me.mDrawWidth
         Info.DashPattern = Me.mDashPattern
+        Info.ScaleDrawWidth = Me.mblnScaleDrawWidth
+        Info.ScaleLineStyle = Me.mblnScaleDashPattern
         If Me.mCustomPen IsNot Nothing Then Info.CustomPen = CType(Me.mCustomPen.Clone, Pen)
         Info.Overlay = Me.mblnOverlay
         Return Info
