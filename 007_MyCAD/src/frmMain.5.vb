@@ -120,7 +120,7 @@ Partial Public Class frmMain
             Else
                 mMainClass.ObjectSnapHandler.SnapTo.AngleSetting = datAngle
                 ' Keeps the toolbar snap angle box showing the same value as the menu box.
-                tstbSnapAngle.Text = mnutbToolsObjectSnapAngle.Text
+                tstbSnapAngle.Text = CStr(datAngle.Degrees) & "°"
             End If
 
             ' The box shows the simplified angle in degrees with a degree sign. Tag picks up this
