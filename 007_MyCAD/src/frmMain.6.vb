@@ -259,6 +259,7 @@ Partial Public Class frmMain
 
         mMainClass.ZP().ZoomPercent(CDbl(tempText))
         mMainClass.RedrawGraphics()
+        tscbZoomPercent.Tag = tscbZoomPercent.Text
 
         cmdInput.Focus()
 
