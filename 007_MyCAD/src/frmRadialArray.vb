@@ -164,9 +164,18 @@ Public Class frmRadialArray
     Private Sub Finish()
         If Not marlOverlayObjects Is Nothing Then
             ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
+            marlOverlayObjects = Nothing
         End If
         mMainClass.GraphicsHandler.Present()
         Me.Close()
+    End Sub
+
+    Private Sub frmRadialArray_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If Not marlOverlayObjects Is Nothing Then
+            ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
+            marlOverlayObjects = Nothing
+            mMainClass.GraphicsHandler.Present()
+        End If
     End Sub
 
     Private Sub cmdZoomFit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdZoomFit.Click
