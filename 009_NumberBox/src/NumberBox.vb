@@ -14,7 +14,7 @@ Public Class NumberBox
 		End Get
 		Set(ByVal Value As Boolean)
 			mblnAllowDecimal = Value
-			If Not Value AndAlso InStr(MyBase.Text, ".") Then
+			If Not Value AndAlso InStr(MyBase.Text, ".") AndAlso IsNumeric(MyBase.Text) Then
 				' CInt rounds to nearest, ties to even: 2.5 becomes 2, 3.7 becomes 4.
 				MyBase.Text = CInt(MyBase.Text)
 			End If
@@ -26,7 +26,7 @@ Public Class NumberBox
 			Dim dblTxtValue As Decimal
 
 			' Partial entries that CDec cannot parse count as the minimum, even with no limit set.
-			If MyBase.Text = "" OrElse MyBase.Text = "-" OrElse MyBase.Text = "." Then
+			If Not IsNumeric(MyBase.Text) Then
 				dblTxtValue = mMinVal
 			Else
 				dblTxtValue = CDec(MyBase.Text)
