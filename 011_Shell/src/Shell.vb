@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 
 Public Module Shell
 #Region "API"
-    <StructLayout(LayoutKind.Sequential)>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
     Private Structure SHELLEXECUTEINFO
         Dim cbSize As Integer
         Dim fMask As Integer
@@ -12,28 +12,28 @@ Public Module Shell
         Dim lpParameters As String
         Dim lpDirectory As String
         Dim nShow As Integer
-        Dim hInstApp As Integer
+        Dim hInstApp As IntPtr
         Dim lpIDList As IntPtr
         Dim lpClass As String
         Dim hkeyClass As IntPtr
         Dim dwHotKey As Int32
-        Dim hIcon As Int32
+        Dim hIcon As IntPtr
         Dim hProcess As IntPtr
     End Structure
     Private Const SEE_MASK_INVOKEIDLIST As Int32 = &HC
     Private Const SEE_MASK_NOCLOSEPROCESS As Int32 = &H40
     Private Const SEE_MASK_FLAG_NO_UI As Int32 = &H400
     Private Const SW_SHOW As Int32 = 5
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (
-        ByVal hwnd As Int32,
+    Private Declare Unicode Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteW" (
+        ByVal hwnd As IntPtr,
         ByVal lpOperation As String,
         ByVal lpFile As String,
         ByVal lpParameters As String,
         ByVal lpDirectory As String,
         ByVal nShowCmd As Int32
-        ) As Int32
+        ) As IntPtr
 
-    Private Declare Function ShellExecuteEx Lib "shell32.dll" (ByRef SEI As SHELLEXECUTEINFO) As Integer
+    Private Declare Unicode Function ShellExecuteEx Lib "shell32.dll" Alias "ShellExecuteExW" (ByRef SEI As SHELLEXECUTEINFO) As Integer
 #End Region
     Public Sub ShowProperties(FileName As String)
         Dim sei As New SHELLEXECUTEINFO
@@ -55,6 +55,6 @@ Public Module Shell
             strDirectory = Mid(strFile, 1, InStrRev(strFile, "\"))
         End If
         ' The default window state 1 is SW_SHOWNORMAL.
-        ShellExecute(0, strOperation, strFile, strParameters, strDirectory, bytWindowState)
+        ShellExecute(IntPtr.Zero, strOperation, strFile, strParameters, strDirectory, bytWindowState)
     End Sub
 End Module
