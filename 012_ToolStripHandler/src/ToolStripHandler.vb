@@ -35,7 +35,7 @@ Public Class ToolStripHandler
                 ' Only a strip whose Tag is empty gets a label from its name minus the first
                 ' two characters, so "tsEdit" becomes "Edit". Names must be at least two
                 ' characters long or Right gets a negative length.
-                If Trim(ts.Tag = "") = True Then
+                If Trim(ts.Tag) = "" Then
                     ts.Tag = Microsoft.VisualBasic.Right(ts.Name, Len(ts.Name) - 2) & ts.Tag
                 End If
             Next
@@ -102,6 +102,13 @@ Public Class ToolStripHandler
                 ' The menu opens where the right-click happened, in the coordinates of the
                 ' panel that raised it.
                 mContextMenu.Show(CType(sender, Control), New Point(e.X, e.Y))
+                ' Show returns once the menu closes. The items go back into the host menu,
+                ' below the separator if there is one, and the emptied context menu is released.
+                Dim Offset As Integer = IIf(mHostMenu.MenuItems.Contains(mMenuSep), 1, 0)
+                For i = 0 To UBound(mMenuItems)
+                    mHostMenu.MenuItems.Add(HostIndex + Offset + i, mMenuItems(i))
+                Next i
+                mContextMenu.Dispose()
             End If
         End Sub
 
