@@ -108,7 +108,7 @@ Public Class ComDXFIn : Inherits ComBase : Implements UndoRedo.IUndoRedo
             Try
                 ' The lineweight is divided by 25 here and multiplied by 25 on export, so widths
                 ' round-trip. For example, 50 becomes 2.0 and is written back as 50.
-                NewObj.Info.DrawWidth = CSng(CDbl(data.Data) / 25.0)
+                NewObj.Info.DrawWidth = CSng(Double.Parse(data.Data, System.Globalization.CultureInfo.InvariantCulture) / 25.0)
                 NewObj.Info.ScaleDrawWidth = True
             Catch ex As Exception
             End Try
@@ -280,7 +280,7 @@ Public Class ComDXFOut : Inherits ComBase
         ' A DrawWidth of -1 writes no 370 group. A width of 2 is written as 50.
         If Info.DrawWidth <> -1 Then
             RetData += " 370" & vbNewLine
-            RetData += CStr(Info.DrawWidth * 25) & vbNewLine
+            RetData += (Info.DrawWidth * 25).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
         End If
 
         Dim c As Drawing.Color = Info.Color

@@ -401,21 +401,21 @@ Namespace Objects
                 O = O & DXFEntityName() & vbNewLine
 
                 O = O & " 10" & vbNewLine
-                O = O & Center.X & vbNewLine
+                O = O & Center.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
 
                 O = O & " 20" & vbNewLine
-                O = O & Center.Y & vbNewLine
+                O = O & Center.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
 
                 O = O & " 40" & vbNewLine
-                O = O & Radius & vbNewLine
+                O = O & Radius.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
 
                 O = O & " 50" & vbNewLine
                 ' DXF group 50 is the start angle and group 51 the end angle, both in degrees. DXF
                 ' draws the arc counterclockwise from 50 to 51.
-                O = O & mStartAngle.Degrees & vbNewLine
+                O = O & mStartAngle.Degrees.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
 
                 O = O & " 51" & vbNewLine
-                O = O & mEndAngle.Degrees & vbNewLine
+                O = O & mEndAngle.Degrees.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
 
                 Return O
             End Get
@@ -427,8 +427,8 @@ Namespace Objects
                 ' PU sets the pen position that AA sweeps from. Coordinates are multiplied by
                 ' ScaleFactor, so x = 2.5 becomes 100 at the default of 40, while the sweep angle
                 ' stays unscaled in degrees.
-                O = O & "PU" & StartPoint.X * ScaleFactor & " " & StartPoint.Y * ScaleFactor & vbNewLine
-                O = O & "AA" & Center.X * ScaleFactor & " " & Center.Y * ScaleFactor & " " & SweepAngle.Degrees & vbNewLine
+                O = O & "PU" & (StartPoint.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & (StartPoint.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
+                O = O & "AA" & (Center.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & (Center.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & SweepAngle.Degrees.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
 
                 Return O
             End Get

@@ -495,22 +495,22 @@ Namespace Objects
                 Dim Data As String = ""
 
                 ' Writes DXF group code/value pairs on alternate lines: 0 is the entity type,
-                ' 10/20 the center and 40 the ratio. Numbers are formatted with the current
+                ' 10/20 the center and 40 the ratio. Numbers are formatted with the invariant
                 ' culture.
                 Data = Data & " 0" & vbCrLf
                 Data = Data & DXFEntityName & vbCrLf
                 Data = Data & " 10" & vbCrLf
-                Data = Data & mCenter.X & vbCrLf
+                Data = Data & mCenter.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data = Data & " 20" & vbCrLf
-                Data = Data & mCenter.Y & vbCrLf
+                Data = Data & mCenter.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data = Data & " 11" & vbCrLf
-                Data = Data & ToExportAs.X & vbCrLf
+                Data = Data & ToExportAs.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data = Data & " 21" & vbCrLf
-                Data = Data & ToExportAs.Y & vbCrLf
+                Data = Data & ToExportAs.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Data = Data & " 40" & vbCrLf
                 ' The ratio of minor to major axis, so b = 3 and a = 5 gives 0.6. A zero major
                 ' axis throws DivideByZeroException.
-                Data = Data & mSemiMinorAxis / mSemiMajorAxis & vbCrLf
+                Data = Data & (mSemiMinorAxis / mSemiMajorAxis).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
 
                 Return Data
             End Get

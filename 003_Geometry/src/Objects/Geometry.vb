@@ -619,8 +619,8 @@ Namespace Objects
                 Dim Commands As String = ""
                 ' The pen goes up to the start, then down to the end, so each line is one
                 ' stroke. Coordinates are multiplied by ScaleFactor.
-                Commands = Commands & "PU" & CDbl(mPoint1.X * ScaleFactor) & " " & CDbl(mPoint1.Y * ScaleFactor) & vbCrLf
-                Commands = Commands & "PD" & CDbl(mPoint2.X * ScaleFactor) & " " & CDbl(mPoint2.Y * ScaleFactor) & vbCrLf
+                Commands = Commands & "PU" & CDbl(mPoint1.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & CDbl(mPoint1.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
+                Commands = Commands & "PD" & CDbl(mPoint2.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & CDbl(mPoint2.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                 Return Commands
             End Get
         End Property

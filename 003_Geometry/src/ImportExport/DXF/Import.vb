@@ -21,39 +21,39 @@ Namespace ImportExport.DXF
         Public Function ImportLine(ByVal DXFSection As DXFSection) As Line
             Dim Line As New Geometry.Objects.Line
             Line.Point1 = New Geometry.Objects.PointD( _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data), _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data))
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), _
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture))
             Line.Point2 = New Geometry.Objects.PointD( _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(11).Data), _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(21).Data))
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(11).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), _
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(21).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture))
             Return Line
         End Function
         Public Function ImportArc(ByVal DXFSection As DXFSection) As Arc
             Dim Arc As New Arc
             Arc.Center = New Geometry.Objects.PointD( _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data), _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data))
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), _
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture))
             ' Code 40 holds the radius.
-            Arc.Radius = CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(40).Data)
+            Arc.Radius = Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(40).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)
             ' Codes 50 and 51 hold the start and end angles, which are in degrees in this format.
-            Arc.StartAngle = Angle.D(CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(50).Data), False)
-            Arc.EndAngle = Angle.D(CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(51).Data), False)
+            Arc.StartAngle = Angle.D(Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(50).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), False)
+            Arc.EndAngle = Angle.D(Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(51).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), False)
             Return Arc
         End Function
         Public Function ImportCircle(ByVal DXFSection As DXFSection) As Circle
             Dim Circle As New Circle
             Circle.Center = New Geometry.Objects.PointD( _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data), _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data))
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), _
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture))
             ' Code 40 holds the radius; the center comes from codes 10 and 20, as for arcs.
-            Circle.Radius = CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(40).Data)
+            Circle.Radius = Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(40).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)
             Return Circle
         End Function
         Public Function ImportPoint(ByVal DXFSection As DXFSection) As PointObject
             ' Codes 10 and 20 hold the location.
             Return New PointObject(New Geometry.Objects.PointD( _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data), _
-                CDec(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data)))
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(10).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), _
+                Decimal.Parse(DXFSection.GroupCodeDataPairs.ItemByGroupCode(20).Data, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)))
         End Function
     End Module
 End Namespace

@@ -119,14 +119,14 @@ Namespace ImportExport.HPGL
                         ' radius come from the centre to the current pen position. Fewer than
                         ' three values throws IndexOutOfRangeException.
                         Dim tLineData As String() = LineData(Lines(Scan))
-                        Dim tPoint As New PointD(CDec(tLineData(0)) / ScaleFactor, CDec(tLineData(1)) / ScaleFactor)
+                        Dim tPoint As New PointD(Decimal.Parse(tLineData(0), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor, Decimal.Parse(tLineData(1), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor)
                         ' For AR the centre is given as an offset from the current pen position.
                         If Left(Lines(Scan), 2) = "AR" Then tPoint = tPoint + LastPoint
                         Dim Radius As Decimal = LineLen(tPoint, LastPoint)
                         Dim StartAngle As Angle = Angle.BetweenPoints(tPoint, LastPoint, True)
-                        Dim EndAngle As Angle = StartAngle + Angle.D(CDec(tLineData(2)), False)
+                        Dim EndAngle As Angle = StartAngle + Angle.D(Decimal.Parse(tLineData(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), False)
                         'Arcs are always set anticlockwise, so a negative (clockwise) sweep runs from its end to its start
-                        Output.Add(If(CDec(tLineData(2)) < 0, New Arc(tPoint, Radius, EndAngle, StartAngle), New Arc(tPoint, Radius, StartAngle, EndAngle)))
+                        Output.Add(If(Decimal.Parse(tLineData(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) < 0, New Arc(tPoint, Radius, EndAngle, StartAngle), New Arc(tPoint, Radius, StartAngle, EndAngle)))
                         ' The pen ends at the arc's end point, where the next command starts.
                         LastPoint = PointD.ByStartAngleLength(tPoint, EndAngle, Radius)
                         NoLine = False
@@ -134,7 +134,7 @@ Namespace ImportExport.HPGL
                         Dim tLineData As String() = LineData(Lines(Scan))
                         ' The circle is centred on the current pen position. The radius is the
                         ' first value divided by ScaleFactor.
-                        Output.Add(New Circle(LastPoint, CDec(CDbl(tLineData(0)) / ScaleFactor)))
+                        Output.Add(New Circle(LastPoint, CDec(Double.Parse(tLineData(0), System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor)))
                         NoLine = False
                     Case Else
                         'Unknown command
@@ -171,7 +171,7 @@ Namespace ImportExport.HPGL
             Dim Scan As Integer
 
             For Scan = 0 To UBound(tLineData) Step 2
-                Dim tPoint As New PointD(CDec(tLineData(Scan)) / ScaleFactor, CDec(tLineData(Scan + 1)) / ScaleFactor)
+                Dim tPoint As New PointD(Decimal.Parse(tLineData(Scan), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor, Decimal.Parse(tLineData(Scan + 1), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor)
                 Dim tPointO As Object = tPoint 'To stop premature casting
                 If Relative = True Then 'Co-ordinates adjusted to make them relative
                     ' Every pair is offset from the pair before it, the first from the LastPoint passed in.

@@ -20,12 +20,12 @@ Namespace ImportExport.DXF.TablesSections
                 _DXFData &= " 72" & vbNewLine & "65" & vbNewLine
                 ' This count must equal the number of 49 lines written below.
                 _DXFData &= " 73" & vbNewLine & UBound(DXFDashPattern) + 1 & vbNewLine
-                _DXFData &= " 40" & vbNewLine & TotalPatternLength & vbNewLine
+                _DXFData &= " 40" & vbNewLine & TotalPatternLength.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 For i As Integer = 0 To UBound(DXFDashPattern)
-                    _DXFData &= " 49" & vbNewLine & DXFDashPattern(i) & vbNewLine
+                    _DXFData &= " 49" & vbNewLine & DXFDashPattern(i).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 Next i
                 If ScaleValue <> 1 Then
-                    _DXFData &= " 46" & vbNewLine & ScaleValue & vbNewLine
+                    _DXFData &= " 46" & vbNewLine & ScaleValue.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 End If
                 Return _DXFData
             End Get
