@@ -45,6 +45,8 @@ Public Class ComTrim
 
 #Region "Methods"
     Public Overrides Sub Start()
+        marlAdded = New ArrayList
+        marlRemoved = New ArrayList
         MainClass.RequestObjectSelect("Select cutting edges", 1, -1, Nothing, True, False, ObjectSelectModes.AddClickedObject)
         mstrComPos = "CE"
     End Sub
@@ -182,8 +184,6 @@ Restart:
             marlCE = DirectCast(MainClass.SelectedObjects.Clone, ArrayList)
             Prompt_("Select portions to trim or " & AvailableCommands.GenerateAvailableCommandString)
             mstrComPos = "Trim"
-            marlAdded = New ArrayList
-            marlRemoved = New ArrayList
         Else
             RePrompt()
             MainClass.SelectedObjects = DirectCast(marlCE.Clone, ArrayList)
