@@ -106,6 +106,7 @@ Imports MyCollections
     End Sub
 
     Public Overrides Sub Cancel()
+        If mstrComPos = "ESO" Then AvailableCommands.Clear()
         marlObjects = Nothing
         ' Cancel at the erase prompt comes before any undo step exists, so the copies are removed
         ' here.
