@@ -103,8 +103,17 @@ Public Class frmPolarArray
     Private Sub Finish()
         ' This runs for both OK and Cancel, so the preview never stays on the canvas.
         If marlOverlayObjects IsNot Nothing Then ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
+        marlOverlayObjects = Nothing
         mMainClass.GraphicsHandler.Present()
         Me.Close()
+    End Sub
+
+    Private Sub frmPolarArray_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If marlOverlayObjects IsNot Nothing Then
+            ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
+            marlOverlayObjects = Nothing
+            mMainClass.GraphicsHandler.Present()
+        End If
     End Sub
 
     Private Sub cmdZoomFit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdZoomFit.Click
