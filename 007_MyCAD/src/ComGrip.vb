@@ -332,7 +332,9 @@ End Class
 	Public Sub Draw(ByVal Canvas As Graphics, Optional ByVal ZoomPan As ZoomPanHandler = Nothing) Implements IDrawable.Draw
 		' A grip shows as a small square around its location.
 		Dim p As PointF = ZoomPan.APOut(CType(Location, PointF))
-		Canvas.DrawRectangle(New Pen(My.Settings.ObjectColor), p.X - 3, p.Y - 3, 6, 6)
+		Using GripPen As New Pen(My.Settings.ObjectColor)
+			Canvas.DrawRectangle(GripPen, p.X - 3, p.Y - 3, 6, 6)
+		End Using
 	End Sub
 
 	Public Sub RelocateOverlay(ByVal NewPosition As Geometry.Objects.PointD)

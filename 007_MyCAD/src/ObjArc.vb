@@ -100,6 +100,7 @@ Public Class ObjArc
         Catch ex As Exception
             Debug.Print("ObjArc.Draw: " & ex.Message)
         End Try
+        penObject.Dispose()
     End Sub
 
 #End Region

@@ -79,6 +79,7 @@ Public Class ObjCircle
     Public Overloads Sub Draw(ByVal Canvas As Graphics, Optional ByVal ZoomPan As GraphicsHandler.ZoomPanHandler = Nothing) Implements GraphicsHandler.IDrawable.Draw
         Dim penObject As Pen = mInfo.GetAppropriatePen(ZoomPan)
         Draw(Canvas, penObject, ZoomPan)
+        penObject.Dispose()
     End Sub
 
     ''' <summary>

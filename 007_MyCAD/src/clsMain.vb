@@ -997,6 +997,7 @@ Public Class clsMain
                         End Select
                     Next
                 End SyncLock
+                Dim MarkerPen As New Pen(My.Settings.ObjectColor)
                 'Draw marker points
                 SyncLock mObjectSnapHandler.MarkerPoints
                     Dim pntPoint As PointD
@@ -1004,17 +1005,18 @@ Public Class clsMain
                         pntPoint = CType(ZP.APOut(MarkerPoint), PointD)
                         ' Marker points are drawn as crosses with 2-pixel arms. The snapped point
                         ' below uses 3-pixel arms over the snap symbol.
-                        Graphics.DrawLine(New Pen(My.Settings.ObjectColor), CSng(pntPoint.X), CSng(pntPoint.Y - 2), CSng(pntPoint.X), CSng(pntPoint.Y + 2))
-                        Graphics.DrawLine(New Pen(My.Settings.ObjectColor), CSng(pntPoint.X - 2), CSng(pntPoint.Y), CSng(pntPoint.X + 2), CSng(pntPoint.Y))
+                        Graphics.DrawLine(MarkerPen, CSng(pntPoint.X), CSng(pntPoint.Y - 2), CSng(pntPoint.X), CSng(pntPoint.Y + 2))
+                        Graphics.DrawLine(MarkerPen, CSng(pntPoint.X - 2), CSng(pntPoint.Y), CSng(pntPoint.X + 2), CSng(pntPoint.Y))
                     Next
                 End SyncLock
 
                 If mObjectSnapHandler.IsSnapped Then
                     Dim pntToDraw As PointD = CType(ZP.APOut(mObjectSnapHandler.SnappedPoint.Point), PointD)
                     mObjectSnapHandler.DrawSnap(Graphics, pntToDraw)
-                    Graphics.DrawLine(New Pen(My.Settings.ObjectColor), CSng(pntToDraw.X), CSng(pntToDraw.Y - 3), CSng(pntToDraw.X), CSng(pntToDraw.Y + 3))
-                    Graphics.DrawLine(New Pen(My.Settings.ObjectColor), CSng(pntToDraw.X - 3), CSng(pntToDraw.Y), CSng(pntToDraw.X + 3), CSng(pntToDraw.Y))
+                    Graphics.DrawLine(MarkerPen, CSng(pntToDraw.X), CSng(pntToDraw.Y - 3), CSng(pntToDraw.X), CSng(pntToDraw.Y + 3))
+                    Graphics.DrawLine(MarkerPen, CSng(pntToDraw.X - 3), CSng(pntToDraw.Y), CSng(pntToDraw.X + 3), CSng(pntToDraw.Y))
                 End If
+                MarkerPen.Dispose()
             End If
         Catch ex As Exception
             ' Any drawing error cancels this overlay pass and is not passed on to the graphics
@@ -1057,6 +1059,7 @@ Public Class clsMain
             arcCurrent.Info.CustomPen = pnDash
             arcCurrent.Draw(Canvas, mZoomPanHandler)
         End If
+        pnDash.Dispose()
     End Sub
     Public Function ZP() As ZoomPanHandler
         Return mZoomPanHandler
