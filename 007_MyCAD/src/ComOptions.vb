@@ -25,6 +25,7 @@ Public Class ComOptions
             ' show at once.
             MainClass.RedrawGraphics()
         End If
+        f.Dispose()
 
         Finished_()
     End Sub

@@ -187,6 +187,7 @@ Partial Public Class frmMain
     Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click
         Dim frmNewAbout As New frmSplash(True)
         frmNewAbout.ShowDialog()
+        frmNewAbout.Dispose()
     End Sub
 
 #End Region
@@ -716,6 +717,7 @@ Partial Public Class frmMain
     Private Sub lstPrompt_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lstPrompt.MouseDoubleClick
         Dim frmShowCom As New frmComHistory(lstPrompt.Items)
         frmShowCom.ShowDialog()
+        frmShowCom.Dispose()
     End Sub
 
     Private Sub spcMain_SplitterMoved(sender As Object, e As System.Windows.Forms.SplitterEventArgs) Handles spcMain.SplitterMoved
