@@ -206,9 +206,9 @@ Namespace Objects
 #Region "Point specific Functions"
 
         Public Function NearestPointTo(ByVal Point As PointD) As PointD Implements INearestPointTo.NearestPointTo
-            ' The direction from the center to Point is used as the parameter t, so the result
+            ' The ellipse point on the ray from the center through Point is taken, so the result
             ' always lies on the ellipse.
-            NearestPointTo = PointByAngle(Angle.BetweenPoints(mCenter, Point))
+            NearestPointTo = PointByAngle(ParameterOf(Point))
         End Function
 
         Public Function IsInVicinityOf(ByVal Point As PointD, _
