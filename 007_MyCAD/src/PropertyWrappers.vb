@@ -57,7 +57,7 @@ Friend Class LineWidthConverter
     End Function
 
     Public Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
-        If destinationType Is GetType(Single) Then
+        If destinationType Is GetType(String) Then
             Return True
         End If
         Return (MyBase.CanConvertTo(context, destinationType))

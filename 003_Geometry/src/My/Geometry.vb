@@ -373,7 +373,7 @@ End Structure
 Public Class AngleConverter
     Inherits System.ComponentModel.ExpandableObjectConverter
     Public Overloads Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
-        If destinationType Is GetType(Angle) Then
+        If destinationType Is GetType(String) Then
             Return True
         End If
         Return MyBase.CanConvertTo(context, destinationType)
