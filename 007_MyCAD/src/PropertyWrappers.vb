@@ -279,6 +279,10 @@ Friend Class PWLine
         Set(ByVal Value As Angle)
             Dim NewPoint2 As PointD
 
+            If Value.IsEmpty Then
+                Exit Property
+            End If
+
             ' Point1 and the current length stay fixed and Point2 is moved to the new angle; the
             ' undo step is again a Point2 change.
             NewPoint2 = PointD.ByStartAngleLength(mLineObject.Point1, Value, mLineObject.Length)
