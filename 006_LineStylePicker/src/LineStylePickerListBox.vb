@@ -181,7 +181,7 @@ Public Class LineStylePickerListBox
     ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles Me.SelectedIndexChanged
         ' When custom styles are allowed, the custom entry is always the last row.
-        If mblnAllowCustom AndAlso (SelectedIndex = (Items.Count - 1)) Then
+        If mblnAllowCustom AndAlso SelectedIndex <> -1 AndAlso (SelectedIndex = (Items.Count - 1)) Then
             Dim lsfd As New CustomLineStyleDialog
 
             If mintLastSelectedIndex >= 0 AndAlso _
