@@ -114,7 +114,7 @@ Public Class ColorPickerComboBox
         If mblnAllowCustom AndAlso SelectedIndex <> -1 AndAlso (SelectedIndex = (Items.Count - 1)) Then
             Dim cd As New ColorDialog
 
-            cd.Color = mColorItems.Item(mintLastSelectedIndex).Color
+            If mintLastSelectedIndex >= 0 AndAlso mintLastSelectedIndex < mColorItems.Count Then cd.Color = mColorItems.Item(mintLastSelectedIndex).Color
             If (cd.ShowDialog() = DialogResult.OK) Then
                 SelectColor(cd.Color)
             Else

@@ -119,7 +119,7 @@ Public Class ColorPickerUITypeEditor
 
             ' The dialog starts from the color of the row selected before the
             ' custom entry.
-            cd.Color = mColorItems.Item(mintLastSelectedIndex).Color
+            If mintLastSelectedIndex >= 0 AndAlso mintLastSelectedIndex < mColorItems.Count Then cd.Color = mColorItems.Item(mintLastSelectedIndex).Color
             If (cd.ShowDialog() = DialogResult.OK) Then
                 SelectColor(cd.Color)
 

@@ -191,6 +191,8 @@ Public Class LineStylePickerUITypeEditor
             Dim lsfd As New CustomLineStyleDialog
 
             ' The dialog starts from the pattern of the row selected before the custom entry.
+            If mintLastSelectedIndex >= 0 AndAlso _
+            mintLastSelectedIndex < mLineStyleItems.Count Then _
             lsfd.DashPattern = mLineStyleItems.Item(mintLastSelectedIndex). _
             DashPattern
             If (lsfd.ShowDialog() = DialogResult.OK) Then
