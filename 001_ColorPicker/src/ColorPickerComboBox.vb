@@ -122,6 +122,7 @@ Public Class ColorPickerComboBox
                 ' ordinary row and only records it.
                 SelectedIndex = mintLastSelectedIndex
             End If
+            cd.Dispose()
         End If
 
         ' Runs after the dialog, so it records the row chosen or restored, never

@@ -75,7 +75,9 @@ Public Class ColorPickerCommon
 
         If TypeOf Item Is ColorPickerItem Then
             Dim rectSwatch As New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, 20, e.Bounds.Height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(CType(Item, ColorPickerItem).Color), rectSwatch)
+            Using br As New SolidBrush(CType(Item, ColorPickerItem).Color)
+                e.Graphics.FillRectangle(br, rectSwatch)
+            End Using
             e.Graphics.DrawRectangle(Pens.Black, rectSwatch)
 
             intTextLeft = rectSwatch.Right + 4
@@ -84,7 +86,9 @@ Public Class ColorPickerCommon
             strItem = CType(Item, String)
         End If
 
-        e.Graphics.DrawString(strItem, e.Font, New SolidBrush(e.ForeColor), intTextLeft, e.Bounds.Y)
+        Using br As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(strItem, e.Font, br, intTextLeft, e.Bounds.Y)
+        End Using
     End Sub
 
 End Class

@@ -130,6 +130,7 @@ Public Class ColorPickerUITypeEditor
             Else
                 SelectedIndex = mintLastSelectedIndex
             End If
+            cd.Dispose()
         End If
 
         mintLastSelectedIndex = SelectedIndex

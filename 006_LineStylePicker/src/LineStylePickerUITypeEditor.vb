@@ -207,6 +207,7 @@ Public Class LineStylePickerUITypeEditor
                 ' and only records it.
                 SelectedIndex = mintLastSelectedIndex
             End If
+            lsfd.Dispose()
         End If
 
         ' Runs after the dialog, so it records the row chosen or restored, never the custom
