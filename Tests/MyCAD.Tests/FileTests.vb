@@ -128,23 +128,30 @@ Public Class FileTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub DXFOutThenInGivesBackObjectsColourLineTypeAndWeight()
-        Dim d = Drawn(), f = TempFile(".dxf")
+    ''' <summary>DXF and HPGL numbers have a decimal point also where the culture writes a comma.</summary>
+    <Theory>
+    <InlineData("en-US")>
+    <InlineData("de-DE")>
+    Public Sub DXFOutThenInGivesBackObjectsColourLineTypeAndWeight(Culture As String)
+        Dim d = Drawn(), f = TempFile(".dxf"), WasCulture = Threading.Thread.CurrentThread.CurrentCulture
         Dim l = CType(d.Main.Objects(0), IObj).Info
         l.Color = Color.Red
         l.DashPattern = New Single() {3, 1}
         l.DrawWidth = 2
+        CType(d.Main.Objects(0), ObjLine).Point1 = New PointD(0.5D, 0)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Culture)
         Try
             Answer(f)
             d.Type("dxfout")
             Assert.Contains("DXF file exported.", d.Output)
+            Assert.Contains("0.5", File.ReadAllLines(f))
 
             Dim i As New TestDrawing
             Answer(f)
             i.Type("dxfin")
             Assert.Contains("DXF file imported. 4 objects imported.", i.Output)
             Assert.Equal("ObjLine,ObjCircle,ObjArc,ObjPoint", TypeNames(i))
+            Assert.Equal(New PointD(0.5D, 0), CType(i.Main.Objects(0), ObjLine).Point1)
             Assert.Equal(New PointD(100, 0), CType(i.Main.Objects(0), ObjLine).Point2)
             Assert.Equal(New PointD(10, 10), CType(i.Main.Objects(3), ObjPoint).Location)
             Dim li = CType(i.Main.Objects(0), IObj).Info
@@ -152,14 +159,18 @@ Public Class FileTests
             Assert.Equal(New Single() {3, 1}, li.DashPattern)
             Assert.Equal(2.0F, li.DrawWidth)
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = WasCulture
             File.Delete(f)
         End Try
     End Sub
 
-    <Fact>
-    Public Sub HPGLOutThenInGivesBackObjects()
-        Dim d = Drawn(), f = TempFile(".plt")
-        CType(d.Main.Objects(0), ObjLine).Point1 = New PointD(10, 20)
+    <Theory>
+    <InlineData("en-US")>
+    <InlineData("de-DE")>
+    Public Sub HPGLOutThenInGivesBackObjects(Culture As String)
+        Dim d = Drawn(), f = TempFile(".plt"), WasCulture = Threading.Thread.CurrentThread.CurrentCulture
+        CType(d.Main.Objects(0), ObjLine).Point1 = New PointD(10.01D, 20)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Culture)
         Try
             Answer(f)
             d.Type("hpglout")
@@ -170,10 +181,11 @@ Public Class FileTests
             i.Type("hpglin")
             Assert.Contains("HPGL file imported.", i.Output)
             Assert.Equal("ObjLine,ObjCircle,ObjArc,ObjPoint", TypeNames(i))
-            Assert.Equal(New PointD(10, 20), CType(i.Main.Objects(0), ObjLine).Point1)
+            Assert.Equal(New PointD(10.01D, 20), CType(i.Main.Objects(0), ObjLine).Point1)
             Assert.Equal(New PointD(100, 0), CType(i.Main.Objects(0), ObjLine).Point2)
             Assert.Equal(20.0, CDbl(CType(i.Main.Objects(1), ObjCircle).Radius), 6)
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = WasCulture
             File.Delete(f)
         End Try
     End Sub

@@ -110,6 +110,21 @@ Public Class LibraryTests
     End Sub
 
     ''' <summary>
+    ''' Collinear lines that overlap, concentric circles of one radius within Leniancy and an arc
+    ''' inside another on the same circle meet everywhere along the overlap.
+    ''' </summary>
+    <Fact>
+    Public Sub OverlappingObjectsHaveInfiniteIntersections()
+        Dim lines = Intersections.Intersections.LineLine(New Line(New PointD(0, 0), New PointD(10, 0)), New Line(New PointD(5, 0), New PointD(15, 0)))
+        Dim circles = Intersections.Intersections.CircleCircle(New Circle(New PointD(0, 0), 5), New Circle(New PointD(0, 0), 5.0000001D), 0.001D)
+        Dim arcs = Intersections.Intersections.ArcArc(New Arc(New PointD(0, 0), 5, Angle.D(30), Angle.D(60)), New Arc(New PointD(0, 0), 5, Angle.D(0), Angle.D(90)))
+
+        Assert.True(lines.InfiniteIntersections)
+        Assert.True(circles.InfiniteIntersections)
+        Assert.True(arcs.InfiniteIntersections)
+    End Sub
+
+    ''' <summary>
     ''' ObjArc draws with Y inverted by mirroring about the horizontal New Line(0, Center.Y).
     ''' </summary>
     <Fact>
@@ -148,6 +163,16 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub ZoomWindowCentresTheWindowWithinItsBorder()
+        Dim zoomPan As New GraphicsHandler.ZoomPanHandler(New GraphicsHandler.GraphicsHandler(New PictureBox With {.Size = New Size(400, 300)}), False)
+
+        zoomPan.ZoomWindow(New RectangleF(0, 0, 200, 100), 10)
+
+        Assert.Equal(10.0F, zoomPan.APOut(New PointF(0, 0)).X, 3)
+        Assert.Equal(300.0F, zoomPan.APOut(New PointF(0, 0)).Y + zoomPan.APOut(New PointF(0, 100)).Y, 3)
+    End Sub
+
+    <Fact>
     Public Sub NumberBoxValueKeepsToItsLimitType()
         Dim box As New NumberBox.NumberBox With {.MinimumValue = -360, .MaximumValue = 360}
         Dim limited = Function(limit As ValueLimitType, text As String) As Decimal
@@ -163,6 +188,7 @@ Public Class LibraryTests
         Assert.Equal(0D, limited(ValueLimitType.NonNegative, "-5"))
         Assert.Equal(5D, limited(ValueLimitType.Positive, "-5"))
         Assert.Equal(1D, limited(ValueLimitType.NonZero, "0"))
+        Assert.Equal(-360D, limited(ValueLimitType.None, "-."))
 
         box.ValueLimitType = ValueLimitType.NonNegative
         box.Value = -5

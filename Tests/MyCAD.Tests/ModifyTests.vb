@@ -164,6 +164,31 @@ Public Class ModifyTests
         Assert.Empty(d.Main.OverlayObjects)
     End Sub
 
+    ''' <summary>Picked from its middle line, the chain grows both ways before it is offset.</summary>
+    <Fact>
+    Public Sub OffsetOfAChainPickedInItsMiddleCopiesEveryLine()
+        Dim d As New TestDrawing
+        d.Type("line", "0,0", "20,0", "line", "20,0", "20,20", "line", "20,20", "0,20")
+        d.Type("offset", "2", "20,10", "10,0", "10,20", "", "10,10", "")
+        Assert.Equal(6, d.Lines().Count)
+        Assert.Contains(d.Lines(), Function(l) Near(l.Point1, 0, 2) AndAlso Near(l.Point2, 18, 2))
+        Assert.Contains(d.Lines(), Function(l) Near(l.Point1, 18, 2) AndAlso Near(l.Point2, 18, 18))
+        Assert.Contains(d.Lines(), Function(l) Near(l.Point1, 18, 18) AndAlso Near(l.Point2, 0, 18))
+    End Sub
+
+    <Fact>
+    Public Sub GripsOfOneObjectPickedTogetherAllMove()
+        Dim d As New TestDrawing
+        d.Type("line", "0,0", "0.1,0", "grip", "0.05,0", "", "0,0")
+        Dim p As PointF = d.Main.ZP.APOut(New PointF(30, 30))
+        d.Main.MouseMove(d.Canvas, New MouseEventArgs(MouseButtons.None, 0, CInt(p.X), CInt(p.Y), 0))
+        d.Type("@0,5", "")
+        Assert.DoesNotContain(d.Output, Function(s) s.StartsWith("Cancelling current command"))
+        Dim l As ObjLine = Assert.Single(d.Lines())
+        AssertPoint(0, 5, l.Point1)
+        AssertPoint(0, 5, l.Point2)
+    End Sub
+
     ''' <summary>
     ''' These commands change the drawing before they finish, so Esc part-way must undo it.
     ''' </summary>
@@ -173,6 +198,7 @@ Public Class ModifyTests
     <InlineData("offset", "5", "5,0", "", "5,20")>
     <InlineData("trim", "10,3", "", "5,0")>
     <InlineData("break", "5,0", "", "4,0")>
+    <InlineData("break", "5,0", "", "4,0", "2,0")>
     <InlineData("fillet", "5", "5,0", "20,10", "")>
     <InlineData("grip", "5,0", "", "0,0", "@0,5")>
     <InlineData("patharray", "5,0", "", "0,0", "20,10", "3")>
@@ -184,6 +210,19 @@ Public Class ModifyTests
         Assert.NotEqual(before, Drawn(d))
         d.Main.ComCancel()
         Assert.Equal(before, Drawn(d))
+        Assert.Null(d.Main.CurrentCommand)
+    End Sub
+
+    ''' <summary>Esc at the first prompt of a run, also after a finished run, ends it cleanly.</summary>
+    <Theory>
+    <InlineData("fillet", "5", "10,0", "20,10", "", "", "fillet")>
+    <InlineData("trim")>
+    Public Sub EscapeAtTheFirstPromptEndsTheCommandCleanly(ParamArray input() As String)
+        Dim d As New TestDrawing
+        d.Type("line", "0,0", "20,0", "line", "20,0", "20,20")
+        d.Type(input)
+        d.Main.ComCancel()
+        Assert.DoesNotContain(d.Output, Function(s) s.StartsWith("Error whilst cancelling"))
         Assert.Null(d.Main.CurrentCommand)
     End Sub
 End Class
