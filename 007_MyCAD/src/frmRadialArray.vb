@@ -1,5 +1,4 @@
-Imports Objs2006 = Geometry.Objects
-Imports Geo2006 = Geometry.Functions
+Imports Geometry
 Imports Buffer
 Imports GH = GraphicsHandler
 Imports MyCollections.MyCollections
@@ -9,7 +8,7 @@ Public Class frmRadialArray
 
     Private mMainClass As clsMain
     Private marlObjects As ArrayList
-    Private mpntCenter As Objs2006.PointD
+    Private mpntCenter As PointD
     Private marlOverlayObjects As ArrayList = Nothing
 
     ''' <summary>
@@ -23,7 +22,7 @@ Public Class frmRadialArray
         OffsetAngle = 4
     End Enum
 
-    Public Sub New(ByVal MainClass As clsMain, ByVal Objects As ArrayList, ByVal Center As Objs2006.PointD)
+    Public Sub New(ByVal MainClass As clsMain, ByVal Objects As ArrayList, ByVal Center As PointD)
         MyBase.New()
 
         Me.InitializeComponent()
@@ -121,7 +120,7 @@ Public Class frmRadialArray
             ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
         End If
         ' No copy callback is passed here, so grouping is cloned only for the result built on OK.
-        marlOverlayObjects = Geo2006.GenerateRadialArray(marlObjects, mpntCenter, intNumObjects, Geometry.Angle.D(ntbOffsetAngle.Value, False), chkRotate.Checked, Nothing)
+        marlOverlayObjects = Functions.GenerateRadialArray(marlObjects, mpntCenter, intNumObjects, Geometry.Angle.D(ntbOffsetAngle.Value, False), chkRotate.Checked, Nothing)
         For Each obj As IObj In marlOverlayObjects
             obj.Info.Overlay = True
         Next
@@ -145,7 +144,7 @@ Public Class frmRadialArray
                     CInt(IIf(Math.Abs(ntbSweepAngle.Value) = 360 AndAlso 360 Mod Math.Abs(ntbOffsetAngle.Value) = 0, 0, 1)) _
                 )
         End If
-        ReturnObjects = Geo2006.GenerateRadialArray(marlObjects, mpntCenter, intNumObjects, Geometry.Angle.D(ntbOffsetAngle.Value, False), chkRotate.Checked, AddressOf OnCopy)
+        ReturnObjects = Functions.GenerateRadialArray(marlObjects, mpntCenter, intNumObjects, Geometry.Angle.D(ntbOffsetAngle.Value, False), chkRotate.Checked, AddressOf OnCopy)
         Finish()
     End Sub
 
@@ -179,15 +178,15 @@ Public Class frmRadialArray
     End Sub
 
     Private Sub cmdZoomFit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdZoomFit.Click
-        Dim rect As RectangleF = Geo2006.GetBoundingRectangle(marlObjects)
-        Dim pnt As Objs2006.PointD = CType(rect.Location, Objs2006.PointD)
+        Dim rect As RectangleF = Functions.GetBoundingRectangle(marlObjects)
+        Dim pnt As PointD = CType(rect.Location, PointD)
         pnt.X += rect.Width / 2
         pnt.Y += rect.Height / 2
         ' Radius is the distance to the selection's centre plus half its diagonal, so every
         ' rotated copy fits.
-        Dim len As Decimal = Geo2006.LineLen(mpntCenter, pnt)
-        len += Geo2006.LineLen(CType(rect.Location, Objs2006.PointD), pnt)
-        Dim circ As New Objs2006.Circle(mpntCenter, len)
+        Dim len As Decimal = Functions.LineLen(mpntCenter, pnt)
+        len += Functions.LineLen(CType(rect.Location, PointD), pnt)
+        Dim circ As New Circle(mpntCenter, len)
         mMainClass.ZP.ZoomWindow(circ.BoundingRectangle, 10)
         mMainClass.RedrawGraphics()
     End Sub
