@@ -46,7 +46,7 @@ public class GroupHandlerTests
     }
 
     /// <summary>
-    /// Issue 20: the program hands in every member of the picked groups. A group over a group that
+    /// The program hands in every member of the picked groups. A group over a group that
     /// holds another group joins each top group once; before, the middle group's top, the new
     /// group, was made its own parent, and the next look-up of a top group never ended.
     /// </summary>

@@ -199,7 +199,7 @@ Public Class DrawTests
     End Sub
 
     ''' <summary>
-    ''' Issue 21: a number that begins the default (1 of 10, 3 of 30) is taken as typed.
+    ''' A number that begins the default (1 of 10, 3 of 30) is taken as typed.
     ''' </summary>
     <Fact>
     Public Sub ANumberThatBeginsTheDefaultIsTakenAsTyped()

@@ -10,7 +10,7 @@ Public Class EditTests
     End Function
 
     ''' <summary>
-    ''' Issue 5: one step each way, then several at once as the Undo drop-down does it.
+    ''' One step each way, then several at once as the Undo drop-down does it.
     ''' </summary>
     <Fact>
     Public Sub UndoAndRedoOneStepAndSeveral()
@@ -136,7 +136,7 @@ Public Class EditTests
     End Sub
 
     ''' <summary>
-    ''' Issue 13: Esc on the quick-select that a click on empty canvas starts must not leave the next selector skipping its command.
+    ''' Esc on the quick-select that a click on empty canvas starts must not leave the next selector skipping its command.
     ''' </summary>
     <Fact>
     Public Sub EraseAfterAnEscapedQuickSelect()

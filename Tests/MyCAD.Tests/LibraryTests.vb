@@ -68,7 +68,7 @@ Public Class LibraryTests
     End Sub
 
     ''' <summary>
-    ''' Issue 14: a file with LF line ends; each relative pair goes on from the pair before it; a clockwise arc leaves the pen at its end.
+    ''' A file with LF line ends; each relative pair goes on from the pair before it; a clockwise arc leaves the pen at its end.
     ''' </summary>
     <Fact>
     Public Sub HpglReadsLfLinesRelativePairsAndClockwiseArcs()

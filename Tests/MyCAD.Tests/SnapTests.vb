@@ -64,7 +64,7 @@ Public Class SnapTests
     End Sub
 
     ''' <summary>
-    ''' Issue 15: the Shift+right-click menu and the "H" drop-down borrow the Tools menu's own snap
+    ''' The Shift+right-click menu and the "H" drop-down borrow the Tools menu's own snap
     ''' items. Each must be hit where its strip lays it out, and the Tools menu must get them back.
     ''' </summary>
     <Fact>
