@@ -40,7 +40,7 @@ Public Module Shell
         ' shell32 rejects the structure unless cbSize matches its size.
         sei.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(sei)
         sei.lpFile = FileName
-        sei.nShow = 5
+        sei.nShow = SW_SHOW
         ' INVOKEIDLIST lets the shell run the item's context-menu verbs, which is where
         ' "properties" comes from.
         sei.fMask = SEE_MASK_INVOKEIDLIST
