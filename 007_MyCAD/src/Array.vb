@@ -57,12 +57,12 @@ End Class
             Next
             Return Nothing
         Else
-            Dim ehs As ArrayList = CType(Me.Clone(), ArrayList)
-            ehs.Sort()
+            Dim Sorted As ArrayList = CType(Me.Clone(), ArrayList)
+            Sorted.Sort()
             For Each ca As ComAvailable In Me       'Exact match
                 If UCase(Command) = GetUCaseChars(ca.Command) Then Return ca
             Next
-            For Each ca As ComAvailable In ehs      'Find best match; a number is meant as typed
+            For Each ca As ComAvailable In Sorted      'Find best match; a number is meant as typed
                 If Not IsNumeric(Command) AndAlso LCase(ca.Command) Like LCase(Command) & "*" Then Return ca
             Next
             Return Nothing
@@ -99,18 +99,18 @@ End Class
     End Sub
 
     Public Function GenerateAvailableCommandString() As String
-        Dim ceh As ComAvailable
+        Dim ca As ComAvailable
 
         Dim str As String = ""
         Dim DefaultStr As String = ""
 
-        For Each ceh In Me
-            If ceh.IncludeInCommandStringOrOptions Then
+        For Each ca In Me
+            If ca.IncludeInCommandStringOrOptions Then
                 If str = "" Then str = "["
                 If Len(str) > 1 Then str += "/"
-                str += ceh.Command
+                str += ca.Command
             End If
-            If ceh.IsDefault Then DefaultStr = " <" & ceh.Command & ">"
+            If ca.IsDefault Then DefaultStr = " <" & ca.Command & ">"
         Next
         If str <> "" Then str += "]" Else DefaultStr = Trim(DefaultStr)
         Return str & DefaultStr
