@@ -19,10 +19,10 @@ Namespace Objects
 
         Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As System.Type) As Object
             If destinationType Is GetType(String) AndAlso TypeOf value Is PointD Then
-                Dim BSpline As PointD = DirectCast(value, PointD)
+                Dim pnt As PointD = DirectCast(value, PointD)
                 ' The & operator formats each Decimal with the current culture, not the culture
                 ' argument.
-                Return BSpline.X & ", " & BSpline.Y
+                Return pnt.X & ", " & pnt.Y
             End If
             Return MyBase.ConvertTo(context, culture, value, destinationType)
         End Function
