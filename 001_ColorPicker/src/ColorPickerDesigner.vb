@@ -76,7 +76,7 @@ Public Class ColorPropertyConverter
                 ' Must match the text ConvertFrom checks for and the first drop-down entry.
                 Return "(Default)"
             Else
-                Return CType(value, ColorProperty).CurrentColor.Name
+                Return collP.CurrentColor.Name
             End If
         End If
         Return MyBase.ConvertTo(context, culture, value, destinationType)

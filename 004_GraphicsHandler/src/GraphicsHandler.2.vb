@@ -118,7 +118,6 @@ Public Class ZoomPanHandler
         Dim pntFix As PointF
         Dim pntDifference As PointF
 
-        Dim pntID As PointF = CanvasPoint
         Dim pntCurrent As PointF = APIn(CanvasPoint)
 
         ' Goes through the Zoom property so that non-positive factors are rejected and
@@ -128,7 +127,7 @@ Public Class ZoomPanHandler
         pntFix = APOut(pntCurrent)
         ' Shift the pan by how far the old world point drifted on screen, converted back to world
         ' units, so that it stays under CanvasPoint.
-        pntDifference = pntFix - New SizeF(pntID)
+        pntDifference = pntFix - New SizeF(CanvasPoint)
         pntDifference.X /= mdblZoom
         pntDifference.Y /= mdblZoom
         ' With InvertY, screen Y runs opposite to world Y, so the correction's sign flips.

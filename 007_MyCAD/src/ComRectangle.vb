@@ -135,7 +135,7 @@ Public Class ComRectangle : Inherits ComInputBase : Implements IComIcon, UndoRed
             Dim Point As PointD = .APIn(PreviewPoint)
             If mstrComPos = "P2" Then
                 Dim Lines(3) As Line, I As Integer
-                Lines = LinesFromRectangle(mpnt1, CDec(Point.X - mpnt1.X), CDec(Point.Y - mpnt1.Y))
+                Lines = LinesFromRectangle(mpnt1, Point.X - mpnt1.X, Point.Y - mpnt1.Y)
                 For I = 0 To 3
                     mLines(I).Point1 = Lines(I).Point1
                     mLines(I).Point2 = Lines(I).Point2

@@ -289,8 +289,8 @@ Namespace Objects
 
             Get
                 Dim result As String = ""
-                result &= "PU" & CDec(Location.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & _
-                          CDec(Location.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
+                result &= "PU" & (Location.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & _
+                          (Location.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 result &= "PD" & vbNewLine
                 Return result
             End Get
