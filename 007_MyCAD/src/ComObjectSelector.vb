@@ -346,11 +346,11 @@ MaxReached:
     ''' </summary>
     Public Shared Function GetAppropriateObjectSelectCursor() As Cursor
         Select Case My.Settings.CursorColor
-            Case 0 'Invert
+            Case CursorColors.Invert
                 Return New Cursor(New IO.MemoryStream(My.Resources.Cursor_Rectangle_Invert))
-            Case 1 'Black
+            Case CursorColors.Black
                 Return New Cursor(New IO.MemoryStream(My.Resources.Cursor_Rectangle_Black))
-            Case 2 'White
+            Case CursorColors.White
                 Return New Cursor(New IO.MemoryStream(My.Resources.Cursor_Rectangle_White))
         End Select
     End Function
