@@ -47,8 +47,8 @@ public class GroupHandlerTests
 
     /// <summary>
     /// The program hands in every member of the picked groups. A group over a group that
-    /// holds another group joins each top group once; before, the middle group's top, the new
-    /// group, was made its own parent, and the next look-up of a top group never ended.
+    /// holds another group joins each top group once, so no group becomes its own parent and a
+    /// look-up of a top group always ends.
     /// </summary>
     [Fact]
     public void GroupingTwoLevelsOfGroupsJoinsEachTopGroupOnce()
