@@ -114,7 +114,7 @@ Public Class ColorPickerComboBox
         If mblnAllowCustom AndAlso SelectedIndex <> -1 AndAlso (SelectedIndex = (Items.Count - 1)) Then
             Dim cd As New ColorDialog
 
-            cd.Color = mColorItems.Item(mintLastSelectedIndex).Color
+            If mintLastSelectedIndex >= 0 AndAlso mintLastSelectedIndex < mColorItems.Count Then cd.Color = mColorItems.Item(mintLastSelectedIndex).Color
             If (cd.ShowDialog() = DialogResult.OK) Then
                 SelectColor(cd.Color)
             Else
@@ -122,6 +122,7 @@ Public Class ColorPickerComboBox
                 ' ordinary row and only records it.
                 SelectedIndex = mintLastSelectedIndex
             End If
+            cd.Dispose()
         End If
 
         ' Runs after the dialog, so it records the row chosen or restored, never

@@ -45,6 +45,8 @@ Public Class ComTrim
 
 #Region "Methods"
     Public Overrides Sub Start()
+        marlAdded = New ArrayList
+        marlRemoved = New ArrayList
         MainClass.RequestObjectSelect("Select cutting edges", 1, -1, Nothing, True, False, ObjectSelectModes.AddClickedObject)
         mstrComPos = "CE"
     End Sub
@@ -100,8 +102,13 @@ Restart:
                 Next
                 MyCollections.ArrayListAdd(marlAdded, Objs)
                 ' Only the clicked object is recorded. Intermediate pieces never entered
-                ' MainClass.Objects.
-                marlRemoved.Add(ObjectClicked)
+                ' MainClass.Objects. A piece added earlier in this session is dropped from the added
+                ' list instead, so undo and redo never see it.
+                If marlAdded.Contains(ObjectClicked) Then
+                    marlAdded.Remove(ObjectClicked)
+                Else
+                    marlRemoved.Add(ObjectClicked)
+                End If
                 MainClass.Objects.Remove(ObjectClicked)
                 MyCollections.ArrayListAdd(MainClass.Objects, Objs)
                 ' When a cutting edge is itself trimmed, its pieces replace it as edges and in the
@@ -177,8 +184,6 @@ Restart:
             marlCE = DirectCast(MainClass.SelectedObjects.Clone, ArrayList)
             Prompt_("Select portions to trim or " & AvailableCommands.GenerateAvailableCommandString)
             mstrComPos = "Trim"
-            marlAdded = New ArrayList
-            marlRemoved = New ArrayList
         Else
             RePrompt()
             MainClass.SelectedObjects = DirectCast(marlCE.Clone, ArrayList)

@@ -57,7 +57,7 @@ Friend Class LineWidthConverter
     End Function
 
     Public Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
-        If destinationType Is GetType(Single) Then
+        If destinationType Is GetType(String) Then
             Return True
         End If
         Return (MyBase.CanConvertTo(context, destinationType))
@@ -278,6 +278,10 @@ Friend Class PWLine
         End Get
         Set(ByVal Value As Angle)
             Dim NewPoint2 As PointD
+
+            If Value.IsEmpty Then
+                Exit Property
+            End If
 
             ' Point1 and the current length stay fixed and Point2 is moved to the new angle; the
             ' undo step is again a Point2 change.

@@ -13,16 +13,16 @@ Namespace Objects
         Public Overrides Function CanConvertTo(ByVal context As ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
             ' ConvertTo below formats only to String itself. Every other destination is passed to
             ' the base converter.
-            If destinationType Is GetType(PointD) Then Return True
+            If destinationType Is GetType(String) Then Return True
             Return MyBase.CanConvertTo(context, destinationType)
         End Function
 
         Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As System.Type) As Object
             If destinationType Is GetType(String) AndAlso TypeOf value Is PointD Then
-                Dim BSpline As PointD = DirectCast(value, PointD)
+                Dim pnt As PointD = DirectCast(value, PointD)
                 ' The & operator formats each Decimal with the current culture, not the culture
                 ' argument.
-                Return BSpline.X & ", " & BSpline.Y
+                Return pnt.X & ", " & pnt.Y
             End If
             Return MyBase.ConvertTo(context, culture, value, destinationType)
         End Function

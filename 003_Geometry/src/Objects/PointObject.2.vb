@@ -258,10 +258,10 @@ Namespace Objects
                 result &= " 0" & vbNewLine
                 result &= Me.DXFEntityName & vbNewLine
                 result &= " 10" & vbNewLine
-                ' & formats the Decimal with the current culture.
-                result &= Location.X & vbNewLine
+                ' The Decimal is formatted with the invariant culture.
+                result &= Location.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 result &= " 20" & vbNewLine
-                result &= Location.Y & vbNewLine
+                result &= Location.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 Return result
             End Get
 
@@ -289,8 +289,8 @@ Namespace Objects
 
             Get
                 Dim result As String = ""
-                result &= "PU" & CDec(Location.X * ScaleFactor).ToString & " " & _
-                          CDec(Location.Y * ScaleFactor).ToString & vbNewLine
+                result &= "PU" & (Location.X * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & _
+                          (Location.Y * ScaleFactor).ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
                 result &= "PD" & vbNewLine
                 Return result
             End Get
