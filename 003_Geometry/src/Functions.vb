@@ -678,4 +678,11 @@ Begin:
 	Public Delegate Sub ArrayOnCopy(ByVal OriginalObjects As ArrayList, ByVal CopiedObjects As ArrayList)
 	Public Delegate Sub JoinObjectsOnJoin(ByVal Part1 As Object, ByVal Part2 As Object, ByRef Result As Object)
 
+	''' <summary>
+	''' Reads a number as DXF and HPGL files hold it, with a decimal point whatever the culture.
+	''' </summary>
+	Friend Function InvariantDecimal(ByVal Text As String) As Decimal
+		Return Decimal.Parse(Text, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)
+	End Function
+
 End Module

@@ -119,14 +119,14 @@ Namespace ImportExport.HPGL
                         ' radius come from the centre to the current pen position. Fewer than
                         ' three values throws IndexOutOfRangeException.
                         Dim tLineData As String() = LineData(Lines(Scan))
-                        Dim tPoint As New PointD(Decimal.Parse(tLineData(0), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor, Decimal.Parse(tLineData(1), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor)
+                        Dim tPoint As New PointD(InvariantDecimal(tLineData(0)) / ScaleFactor, InvariantDecimal(tLineData(1)) / ScaleFactor)
                         ' For AR the centre is given as an offset from the current pen position.
                         If Left(Lines(Scan), 2) = "AR" Then tPoint = tPoint + LastPoint
                         Dim Radius As Decimal = LineLen(tPoint, LastPoint)
                         Dim StartAngle As Angle = Angle.BetweenPoints(tPoint, LastPoint, True)
-                        Dim EndAngle As Angle = StartAngle + Angle.D(Decimal.Parse(tLineData(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture), False)
+                        Dim EndAngle As Angle = StartAngle + Angle.D(InvariantDecimal(tLineData(2)), False)
                         'Arcs are always set anticlockwise, so a negative (clockwise) sweep runs from its end to its start
-                        Output.Add(If(Decimal.Parse(tLineData(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) < 0, New Arc(tPoint, Radius, EndAngle, StartAngle), New Arc(tPoint, Radius, StartAngle, EndAngle)))
+                        Output.Add(If(InvariantDecimal(tLineData(2)) < 0, New Arc(tPoint, Radius, EndAngle, StartAngle), New Arc(tPoint, Radius, StartAngle, EndAngle)))
                         ' The pen ends at the arc's end point, where the next command starts.
                         LastPoint = PointD.ByStartAngleLength(tPoint, EndAngle, Radius)
                         NoLine = False
@@ -171,7 +171,7 @@ Namespace ImportExport.HPGL
             Dim Scan As Integer
 
             For Scan = 0 To UBound(tLineData) Step 2
-                Dim tPoint As New PointD(Decimal.Parse(tLineData(Scan), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor, Decimal.Parse(tLineData(Scan + 1), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture) / ScaleFactor)
+                Dim tPoint As New PointD(InvariantDecimal(tLineData(Scan)) / ScaleFactor, InvariantDecimal(tLineData(Scan + 1)) / ScaleFactor)
                 Dim tPointO As Object = tPoint 'To stop premature casting
                 If Relative = True Then 'Co-ordinates adjusted to make them relative
                     ' Every pair is offset from the pair before it, the first from the LastPoint passed in.
