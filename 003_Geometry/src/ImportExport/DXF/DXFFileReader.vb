@@ -155,22 +155,10 @@ Namespace ImportExport.DXF
             End Select
         End Function
         Private Sub StableSortPairs(ByVal pairs As DXFGroupCodeDataPairs)
-            Dim arr(-1) As DXFGroupCodeDataPair
-            For Each gcdp As DXFGroupCodeDataPair In pairs
-                ReDim Preserve arr(UBound(arr) + 1)
-                arr(UBound(arr)) = gcdp
-            Next
-            For i As Integer = 1 To UBound(arr)
-                Dim cur As DXFGroupCodeDataPair = arr(i)
-                Dim j As Integer = i - 1
-                While j >= 0 AndAlso arr(j).CompareTo(cur) > 0
-                    arr(j + 1) = arr(j)
-                    j -= 1
-                End While
-                arr(j + 1) = cur
-            Next
-            For i As Integer = 0 To UBound(arr)
-                pairs.Item(i) = arr(i)
+            ' OrderBy keeps pairs with the same code in their order, which ArrayList.Sort does not.
+            Dim Sorted() As DXFGroupCodeDataPair = pairs.Cast(Of DXFGroupCodeDataPair)().OrderBy(Function(gcdp) gcdp.GroupCode).ToArray()
+            For i As Integer = 0 To UBound(Sorted)
+                pairs.Item(i) = Sorted(i)
             Next
         End Sub
         ''' <summary>
