@@ -59,9 +59,7 @@ Public Class ComObjectSelector
     Public Overrides Sub ComIn(ByVal Command As String)
         If Command = "donE" Then
             If mblnUsingSelectionWindow Then
-                MainClass.OverlayObjects.Remove(mSW)
-                mblnUsingSelectionWindow = False
-                Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
+                DropSelectionWindow()
                 MainClass.GraphicsHandler.Present()
             End If
             ' A MinCount of -1 is below any count, so Done always succeeds then.
@@ -132,22 +130,23 @@ Public Class ComObjectSelector
         End If
     End Sub
 
+    ''' <summary>
+    ''' Takes away a selection window that was started, so the next point is a first point again.
+    ''' </summary>
+    Private Sub DropSelectionWindow()
+        MainClass.OverlayObjects.Remove(mSW)
+        mblnUsingSelectionWindow = False
+        Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
+    End Sub
+
     Friend Sub SelectAll()
-        If mblnUsingSelectionWindow Then
-            MainClass.OverlayObjects.Remove(mSW)
-            mblnUsingSelectionWindow = False
-            Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
-        End If
+        If mblnUsingSelectionWindow Then DropSelectionWindow()
         ' Selects from a snapshot of all objects, so the usual type and count rules still apply.
         TrySelectObjects(DirectCast(MainClass.Objects.Clone, ArrayList))
     End Sub
 
     Friend Sub DeselectAll()
-        If mblnUsingSelectionWindow Then
-            MainClass.OverlayObjects.Remove(mSW)
-            mblnUsingSelectionWindow = False
-            Prompt_("Enter object point" & MainClass.FormatOfPointInput() & " or first point of selection window or " & AvailableCommands.GenerateAvailableCommandString())
-        End If
+        If mblnUsingSelectionWindow Then DropSelectionWindow()
         MainClass.SelectedObjects.Clear()
         MainClass.RedrawGraphics()
         Say("0 object(s) selected.")
