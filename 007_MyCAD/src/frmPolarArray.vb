@@ -101,13 +101,12 @@ Public Class frmPolarArray
     End Sub
 
     Private Sub Finish()
-        ' This runs for both OK and Cancel, so the preview never stays on the canvas.
-        If marlOverlayObjects IsNot Nothing Then ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
-        marlOverlayObjects = Nothing
-        mMainClass.GraphicsHandler.Present()
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' OK, Cancel and any other close come here, so the preview never stays on the canvas.
+    ''' </summary>
     Private Sub frmPolarArray_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         If marlOverlayObjects IsNot Nothing Then
             ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)

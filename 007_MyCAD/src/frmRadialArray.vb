@@ -157,18 +157,13 @@ Public Class frmRadialArray
         Finish()
     End Sub
 
-    ''' <summary>
-    ''' Both OK and Cancel come here, so the preview is always removed.
-    ''' </summary>
     Private Sub Finish()
-        If Not marlOverlayObjects Is Nothing Then
-            ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
-            marlOverlayObjects = Nothing
-        End If
-        mMainClass.GraphicsHandler.Present()
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' OK, Cancel and any other close come here, so the preview never stays on the canvas.
+    ''' </summary>
     Private Sub frmRadialArray_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         If Not marlOverlayObjects Is Nothing Then
             ArrayListSubtract(mMainClass.OverlayObjects, marlOverlayObjects)
