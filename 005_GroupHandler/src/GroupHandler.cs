@@ -70,7 +70,11 @@ namespace GroupHandler
 			if (Group.ParentGroup != null)
 				Group.ParentGroup.Remove(Group);
 			foreach (IGroupable o in Group)
+			{
 				o.Group = o.Group.ParentGroup;
+				if (o.Group != null)
+					o.Group.Add(o);
+			}
 		}
 
 		public static bool UngroupAll(object[] Objects)

@@ -78,4 +78,18 @@ public class GroupHandlerTests
         Assert.Null(inner.ParentGroup);
         Assert.Same(inner, GH.GetHighestParentGroup(a.Group));
     }
+
+    [Fact]
+    public void UngroupingANestedGroupMovesItsMembersIntoTheParent()
+    {
+        Item a = new(), b = new(), c = new();
+        Group inner = GH.GroupObjects(new object[] { a, b });
+        Group outer = GH.GroupObjects(new object[] { a, c });
+
+        GH.Ungroup(inner);
+
+        Assert.Same(outer, a.Group);
+        Assert.Equal(new object[] { c, a, b }, outer.ToArray());
+        Assert.Equal(new object[] { c, a, b }, GH.GetGroupObjects(b.Group).ToArray());
+    }
 }
