@@ -182,7 +182,7 @@ Public Class clsMain
     ''' </summary>
     Public ReadOnly Property LeniancyDecimalPlaces() As Byte
         Get
-            Dim strValue As String = Leniancy.ToString
+            Dim strValue As String = Leniancy.ToString(Globalization.CultureInfo.InvariantCulture)
             Dim chr As Char
             Dim lngCount As Integer = -1
             Dim blnStartCount As Boolean = False

@@ -98,12 +98,20 @@ Public Class ArrayMeasureTests
         Assert.Empty(d.Main.OverlayObjects)
     End Sub
 
-    <Fact>
-    Public Sub MeasureAngleReportsTheSweepBothWays()
-        Dim d As New TestDrawing
-        d.Type("mangle", "0,0", "10,0", "@0,10")
+    <Theory>
+    <InlineData("en-US")>
+    <InlineData("de-DE")>
+    Public Sub MeasureAngleReportsTheSweepBothWays(Culture As String)
+        Dim d As New TestDrawing, WasCulture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Culture)
+        Try
+            d.Type("mangle", "0,0", "10,0", "@0,10")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = WasCulture
+        End Try
         Assert.Contains("Angle: 90° or -270°", d.Output)
-        Assert.Contains(d.Output, Function(s) s.StartsWith("Arc Length: 15.70796"))
+        ' The places shown follow the leniancy setting, 0.0000001, in every culture.
+        Assert.Contains(d.Output, Function(s) s.Replace(",", ".").StartsWith("Arc Length: 15.70796"))
         Assert.Empty(d.Main.OverlayObjects)
     End Sub
 End Class
