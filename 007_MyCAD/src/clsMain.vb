@@ -1119,9 +1119,9 @@ Public Class clsMain
             'Proceed with current command
             Return True
         Else
-            'Disable current command and save
-            ComCancel()
-            ' On Yes, the current command is cancelled and Save is run. Messages are pumped until
+            'Disable running commands and save
+            ComCancelAll()
+            ' On Yes, every running command is cancelled and Save is run. Messages are pumped until
             ' the stack empties, and the result reports whether the save actually succeeded.
             ComIn("Save")
 

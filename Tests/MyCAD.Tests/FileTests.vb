@@ -101,11 +101,17 @@ Public Class FileTests
     Public Sub SaveCheckAnsweredYesSavesTheDrawing()
         Dim d = Drawn(), f = TempFile(".mycad")
         d.Main.FileName = f
+        ' With two commands stacked, a command left below the save would hold the check's wait for good, so a timer ends it.
+        d.Type("line", "0,0", "'zoom")
+        Dim t As New Timer With {.Interval = 3000}
+        AddHandler t.Tick, Sub() d.Main.ComCancelAll()
         Try
+            t.Start()
             Answer()
             Assert.True(d.Main.CheckSaveCanProceed())
             Assert.True(File.Exists(f))
         Finally
+            t.Dispose()
             File.Delete(f)
         End Try
     End Sub
