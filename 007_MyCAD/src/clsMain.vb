@@ -91,9 +91,12 @@ Public Class clsMain
     End Property
     Public ReadOnly Property CurrentCommand() As ICom
         Get
-            ' Peek on an empty stack throws, so Nothing stands for "no command running".
-            If mComStack.Count = 0 Then Return Nothing
-            Return mComStack.Peek
+            ' Peek on an empty stack throws, so Nothing stands for "no command running". The snap
+            ' threads read it too, so the stack is locked here and wherever it is changed.
+            SyncLock mComStack
+                If mComStack.Count = 0 Then Return Nothing
+                Return mComStack.Peek
+            End SyncLock
         End Get
     End Property
     Public ReadOnly Property CommandHistory() As Buffer.Buffer
@@ -261,20 +264,21 @@ Public Class clsMain
     End Sub
 
     ''' <summary>
-    ''' Runs on a worker thread. The command can finish between checks, so every reference to
-    ''' CurrentCommand here can see a different command.
+    ''' Runs on a worker thread. The command can finish meanwhile, so CurrentCommand is read once
+    ''' and every check here sees that one command.
     ''' </summary>
     Private Sub CheckObjectSnap(ByVal Point As Object)
-        If CurrentCommand Is Nothing Then Exit Sub
+        Dim Com As ICom = CurrentCommand
+        If Com Is Nothing Then Exit Sub
 
-        SyncLock CurrentCommand
-            If Not (TypeOf CurrentCommand Is IComInput AndAlso _
-                    CType(CurrentCommand, IComInput).IsRequestingPoint) Then Exit Sub
+        SyncLock Com
+            If Not (TypeOf Com Is IComInput AndAlso _
+                    CType(Com, IComInput).IsRequestingPoint) Then Exit Sub
         End SyncLock
 
         Dim objPoints As Object = Nothing
-        If TypeOf CurrentCommand Is IComObjectConstructor Then
-            objPoints = CType(CurrentCommand, IComObjectConstructor).ObjectUnderConstruction
+        If TypeOf Com Is IComObjectConstructor Then
+            objPoints = CType(Com, IComObjectConstructor).ObjectUnderConstruction
         End If
 
         SyncLock marlObjects
@@ -312,19 +316,20 @@ Public Class clsMain
     End Sub
 
     Private Sub CheckHoverObject(ByVal Point As Object)
-        If CurrentCommand Is Nothing Then Exit Sub
+        Dim Com As ICom = CurrentCommand
+        If Com Is Nothing Then Exit Sub
 
         Dim blnRequestingPoint As Boolean = False
         Dim objPoints As Object = Nothing
 
-        SyncLock CurrentCommand
-            If TypeOf CurrentCommand Is IComInput AndAlso _
-                    CType(CurrentCommand, IComInput).IsRequestingPoint Then
+        SyncLock Com
+            If TypeOf Com Is IComInput AndAlso _
+                    CType(Com, IComInput).IsRequestingPoint Then
                 blnRequestingPoint = True
             End If
 
-            If TypeOf CurrentCommand Is IComObjectConstructor Then
-                objPoints = CType(CurrentCommand, IComObjectConstructor).ObjectUnderConstruction
+            If TypeOf Com Is IComObjectConstructor Then
+                objPoints = CType(Com, IComObjectConstructor).ObjectUnderConstruction
             End If
         End SyncLock
 
@@ -581,7 +586,9 @@ Public Class clsMain
             ' raised during Start already reach this class, and CurrentCommand refers to the new
             ' command.
             ComAddHandlers(ComToStart)
-            mComStack.Push(ComToStart)
+            SyncLock mComStack
+                mComStack.Push(ComToStart)
+            End SyncLock
 
             Com_ResetCursor()
 
@@ -800,7 +807,9 @@ Public Class clsMain
         ' Count is tested before the Pop, so the property grid updates only when the last command
         ' on the stack finishes.
         If mComStack.Count = 1 Then RaiseEvent UpdatePropertyGrid()
-        mComStack.Pop()
+        SyncLock mComStack
+            mComStack.Pop()
+        End SyncLock
 
         If mComStack.Count = 0 Then
             'All commands finished
@@ -861,7 +870,9 @@ Public Class clsMain
         ' The selector is pushed directly, skipping the checks and history in ComIn, and is
         ' treated as part of the requesting command.
         ComAddHandlers(mObjectSelector)
-        mComStack.Push(mObjectSelector)
+        SyncLock mComStack
+            mComStack.Push(mObjectSelector)
+        End SyncLock
         Com_ResetCursor()
 
         mGraphicsHandler.Present()

@@ -141,4 +141,31 @@ Public Class SnapTests
             Assert.True(marked > 20, marked & " pixels of the guide drawn")
         End Using
     End Sub
+
+    ''' <summary>The snap and hover checks run on their own threads while commands start and end on this one.</summary>
+    <Fact>
+    Public Sub SnapAndHoverChecksOutliveTheCommandTheyStartedOn()
+        Dim d As New TestDrawing, Failure As Exception = Nothing, Done As Boolean = False
+        Dim Checks = {"CheckObjectSnap", "CheckHoverObject"}.Select(Function(Name) GetType(clsMain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance)).ToArray()
+        Dim Worker As New Threading.Thread(
+            Sub()
+                Do Until Done OrElse Failure IsNot Nothing
+                    For Each Check As MethodInfo In Checks
+                        Try
+                            Check.Invoke(d.Main, {New PointF(0, 0)})
+                        Catch ex As TargetInvocationException
+                            Failure = ex.InnerException
+                        End Try
+                    Next
+                Loop
+            End Sub)
+        Worker.Start()
+        For i As Integer = 1 To 1000
+            d.Type("line")
+            d.Main.ComCancel()
+        Next
+        Done = True
+        Worker.Join()
+        Assert.Null(Failure)
+    End Sub
 End Class
