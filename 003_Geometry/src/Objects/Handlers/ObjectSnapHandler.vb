@@ -575,8 +575,10 @@ Namespace Objects.Handlers
 
             Dim StartedUsingTemporary As Boolean = False
             If mTempSnapTo Is Nothing Then StartedUsingTemporary = True
-            ' Reset clears mTempSnapTo, so the new setting is assigned only after it. The caller's
-            ' SnapTo instance is stored, so later changes to it take effect here.
+            ' The old setting is dropped before Reset, so replacing one temporary setting with
+            ' another raises no StoppedUsingTemporarySnapTo. The new setting is assigned after
+            ' Reset, which would clear it. The caller's SnapTo instance is stored, so later changes
+            ' to it take effect here.
             mTempSnapTo = Nothing
             Reset(True)
             mTempSnapTo = SnapPoints
